@@ -51,7 +51,11 @@ Partial Public Class FBattl
     Friend WithEvents BtnComandi As System.Windows.Forms.Button
     Private WithEvents BtnCancBattl As System.Windows.Forms.Button
 
-    Private Sub FBattl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    Private Sub FBattl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Avvia_Form_Battl(0)
 
@@ -90,13 +94,13 @@ Partial Public Class FBattl
 
     End Sub
 
-    Private Sub FBattl_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FBattl_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
         Call Disegna_BordoFocus()
     End Sub
-    Private Sub FBattl_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub FBattl_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         Call Disegna_Tutti_i_Bordi_Oggetti()
     End Sub
-    Private Sub FBattl_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub FBattl_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
 
         ' When BloccoChiusura is set, the position is not saved and the indicator slots and form
@@ -118,10 +122,10 @@ Partial Public Class FBattl
 
     End Sub
 
-    Private Sub FBattl_ResizeBegin(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FBattl_ResizeBegin(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeBegin
         Me.Refresh()
     End Sub
-    Private Sub FBattl_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FBattl_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
 
         ' Columns 2 to 5 hold Top, Left, Height and Width in that order. ResizeEnd also fires
         ' after a plain move, so position changes are stored too.
@@ -137,7 +141,7 @@ Partial Public Class FBattl
         Call Disegna_BordoFocus()
 
     End Sub
-    Private Sub FBattl_SizeChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FBattl_SizeChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
 
         ' Setting the size here raises SizeChanged again. On that second pass the value is within
         ' the limit, so it stops. Only the maximum is enforced.
