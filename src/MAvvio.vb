@@ -29,7 +29,7 @@ Module MAvvio
         ReleasePrg = "3.0"
         IPServer = My.Settings.IPServer
         PortaServerSock = My.Settings.PortaServerSock
-        Archivi = Path.Combine(Application.StartupPath, "Archivi") & Path.DirectorySeparatorChar
+        Archivi = Path.Combine(Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location), "Archivi") & Path.DirectorySeparatorChar
 
         QtSot = 7
         NomeSot = New String() {"", "FTSE MIB", "DAX", "EURO STOXX", "BUND", "S&P 500", "NASDAQ", "EUR/USD"}
