@@ -12,6 +12,7 @@ Namespace OleDb
 
         Public Property ConnectionString As String
         Friend Sqlite As SqliteConnection
+        Friend Comandi As New List(Of SqliteCommand)
 
         Public Sub Open()
             Dim Percorso As String = ""
@@ -21,7 +22,9 @@ Namespace OleDb
             Next
             Percorso = Percorso.Replace("\"c, Path.DirectorySeparatorChar)
             Dim Nuovo As Boolean = Not File.Exists(Percorso)
-            Sqlite = New SqliteConnection("Data Source=" & Percorso)
+            ' Write-ahead log: as in Jet, a reader left open does not stop a write on another
+            ' connection.
+            Sqlite = New SqliteConnection("Data Source=" & Percorso & ";Journal Mode=WAL")
             Sqlite.Open()
             If Nuovo Then
                 Using Crea As New SqliteCommand(File.ReadAllText(Path.ChangeExtension(Percorso, ".sql")), Sqlite)
@@ -30,7 +33,12 @@ Namespace OleDb
             End If
         End Sub
 
+        ''' <summary>Ends the statements of the connection too, so that no lock is left behind.</summary>
         Public Sub Close()
+            For Each Cmd As SqliteCommand In Comandi
+                Cmd.Dispose()
+            Next
+            Comandi.Clear()
             If Sqlite IsNot Nothing Then Sqlite.Close()
         End Sub
 
@@ -61,6 +69,7 @@ Namespace OleDb
 
         Private Function Comando() As SqliteCommand
             Dim Cmd As New SqliteCommand(CommandText, Connection.Sqlite)
+            Connection.Comandi.Add(Cmd)
             For Each Valore As Object In Parameters.Valori
                 Cmd.Parameters.Add(New SqliteParameter With {.Value = Valore})
             Next
@@ -72,9 +81,7 @@ Namespace OleDb
         End Function
 
         Public Function ExecuteNonQuery() As Integer
-            Using Cmd As SqliteCommand = Comando()
-                Return Cmd.ExecuteNonQuery()
-            End Using
+            Return Comando().ExecuteNonQuery()
         End Function
 
     End Class

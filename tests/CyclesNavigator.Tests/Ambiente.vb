@@ -98,9 +98,32 @@ Public Module Ambiente
                   Next
                   MyProject.Forms.FLogin.Show()
                   Scrivi_Storici(Cartella)
+                  Salva_Piano(2, 2, 8)
                   MyProject.Forms.FLogin.BtnOffLine.PerformClick()
               End Sub)
         Avviato = True
+    End Sub
+
+    ''' <summary>Saves plan N in the archive: instrument Sot, battleplan Battl, 3 tempi, 2 subcycles.</summary>
+    Public Sub Salva_Piano(ByVal N As Integer, ByVal Sot As Integer, ByVal Battl As Integer)
+        Salva_Dati_Battleplan_dei_Form(N, Sot, Battl, 3, 2, 0, DBattl(Sot, Battl, 3), 2, 255, 9, 20, DBattl(Sot, Battl, 3) + 2 * MargGraf(Battl), _
+                                       0, 0, 6, 1, 2, 5, 1, 6, 20, "", 0, 0, 0, 1)
+    End Sub
+
+    ''' <summary>
+    ''' A new start of the program: the windows go as when the main window closes (nothing saved),
+    ''' a new login window loads, and OffLine starts the program again.
+    ''' </summary>
+    Public Sub Riavvia(ByVal PrimaDiOffline As Action)
+        BloccoChiusura = True
+        For Each F As Form In MyProject.Forms.FMdi.MdiChildren
+            F.Dispose()
+        Next
+        BloccoChiusura = False
+        MyProject.Forms.FLogin.Dispose()
+        MyProject.Forms.FLogin.Show()
+        PrimaDiOffline()
+        MyProject.Forms.FLogin.BtnOffLine.PerformClick()
     End Sub
 
     ''' <summary>Opens plan N through its toolbar button and returns its window.</summary>
