@@ -138,6 +138,11 @@ Public Module Ambiente
         Return Trovata
     End Function
 
+    ''' <summary>Raises a control's event as a user action would, e.g. "OnDoubleClick".</summary>
+    Public Sub Evento(ByVal Oggetto As Control, ByVal Metodo As String)
+        Oggetto.GetType().GetMethod(Metodo, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {GetType(EventArgs)}, Nothing).Invoke(Oggetto, {EventArgs.Empty})
+    End Sub
+
     ''' <summary>Closes every open plan window, as the user would.</summary>
     Public Sub Chiudi_Battl()
         For Each F As Form In MyProject.Forms.FMdi.MdiChildren

@@ -29,7 +29,7 @@ Public Class TestProgramma
                   Dim B As FBattl = Apri_Battl(4)
                   B.Top = 40 : B.Left = 70
                   B.Width = FBattlWidthMin + 50
-                  GetType(Form).GetMethod("OnResizeEnd", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(B, {EventArgs.Empty})
+                  Evento(B, "OnResizeEnd")
                   Riavvia(Sub()
                               Assert.Equal(Col(0), F.FLogin.BackColor)
                               F.FLogin.TxtUser.Text = "mario"
@@ -67,6 +67,40 @@ Public Class TestProgramma
                   Assert.Equal(QtSot, V.CmbSotListBox.Items.Count)
                   Assert.False(V.PanGraf.Visible)
                   Chiudi_Battl()
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Filtro_Disposizioni_Storico_E_Colori_Della_Finestra_Principale()
+        Avvia_Offline()
+        SuGui(Sub()
+                  Apri_Battl(5)
+                  F.FMdi.TSCmbSott.SelectedIndex = 2
+                  Assert.Equal({"  Battl. 2 "}, F.FMdi.MdiChildren.Select(Function(X) X.Text).ToArray())
+                  F.FMdi.TSCmbSott.SelectedIndex = 0
+                  Dim Finestre = F.FMdi.MdiChildren.OfType(Of FBattl)().ToList()
+                  Assert.Equal(QtFormBattl, Finestre.Count)
+                  F.FMdi.TsdDispForm1.PerformClick()
+                  Dim B9 As FBattl = Finestre.Single(Function(X) X.Text = "  Battl. 9 ")
+                  Assert.Equal(New Point(0, FBattlHeightMin), B9.Location)
+                  F.FMdi.TsdDispForm2.PerformClick()
+                  Assert.True(Finestre.All(Function(X) X.Location = Point.Empty))
+                  F.FMdi.TsdDispForm3.PerformClick()
+                  Assert.Equal(New Point(CInt(CoordFormBattl(9, 3)), CInt(CoordFormBattl(9, 2))), B9.Location)
+                  Chiudi_Battl()
+
+                  F.FMdi.TSBtnStorico.PerformClick()
+                  Assert.Equal(CStr(Stor(1, 1, QtMaxStor, 3)), F.FStorico.MsfStor.TextMatrix(1, 3))
+                  F.FStorico.CmbStorTF.SelectedIndex = 4
+                  Assert.Equal(Stor(1, 5, QtMaxStor, 1), F.FStorico.MsfStor.TextMatrix(1, 1))
+                  F.FStorico.Close()
+
+                  Dim Prima As Integer = CombColori
+                  F.FMdi.TSBtnColore.PerformClick()
+                  Assert.Equal(Col(0), F.FMdi.TSBtn1.BackColor)
+                  Carica_Dati_Vari()
+                  Assert.Equal(1 - Prima, CombColori)
+                  F.FMdi.TSBtnColore.PerformClick()
               End Sub)
     End Sub
 
