@@ -197,6 +197,7 @@ Partial Public Class FBattl
         PicFotoGraf.Width = PanGraf.Width
         PicFotoGraf.BorderStyle = BorderStyle.None
         PicFotoGraf.Image = copyRect(PanGraf, New RectangleF(0, 0, PicFotoGraf.Width, PicFotoGraf.Height)).Clone
+        PicFotoGraf.Visible = True
         ' The snapshot is always FBattlWidthMin by FBattlHeightMin, whatever the panel's size, so
         ' an enlarged chart is saved scaled down.
         cimg = New Bitmap(FBattlWidthMin, FBattlHeightMin)

@@ -49,7 +49,8 @@ Public Module Ambiente
                                For Each F As Form In Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
                                    If F.Modal Then
                                        T.Stop()
-                                       F.DialogResult = Risposta
+                                       ' A file or colour dialog takes its OK button, as Enter does.
+                                       If Risposta = DialogResult.OK And F.AcceptButton IsNot Nothing Then F.AcceptButton.PerformClick() Else F.DialogResult = Risposta
                                        Exit For
                                    End If
                                Next
