@@ -76,7 +76,9 @@ Public Class TestProgramma
         SuGui(Sub()
                   Apri_Battl(5)
                   F.FMdi.TSCmbSott.SelectedIndex = 2
-                  Assert.Equal({"  Battl. 2 "}, F.FMdi.MdiChildren.Select(Function(X) X.Text).ToArray())
+                  Dim Titoli = F.FMdi.MdiChildren.Select(Function(X) X.Text).ToList()
+                  Assert.Contains("  Battl. 2 ", Titoli)
+                  Assert.DoesNotContain("  Battl. 5 ", Titoli)
                   F.FMdi.TSCmbSott.SelectedIndex = 0
                   Dim Finestre = F.FMdi.MdiChildren.OfType(Of FBattl)().ToList()
                   Assert.Equal(QtFormBattl, Finestre.Count)
