@@ -143,33 +143,9 @@ Partial Public Class FBattl
     End Sub
     '-------------------------------------------------------------------------------------
     Private Sub BtnColBattl_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnColBattl.Click
-        ' Lets the user pick the chart colour and keeps the dialog's sixteen custom colours in
-        ' ColPers between calls.
-        Dim ColBlu, ColGreen, ColRed As Integer
-        Dim i As Integer
-        Dim DlgColore As New System.Windows.Forms.ColorDialog
-        ColPers(15) = CRgb(0)
-        DlgColore.AllowFullOpen = True
-        DlgColore.CustomColors = New Integer() {ColPers(0), ColPers(1), ColPers(2), ColPers(3), ColPers(4), ColPers(5), ColPers(6), ColPers(7), ColPers(8), ColPers(9), ColPers(10), ColPers(11), ColPers(12), ColPers(13), ColPers(14), ColPers(15)}
-        DlgColore.ShowHelp = True
-        ' Cancelling leaves Color at this starting value, so for a plain RGB value ColorBattl
-        ' comes back unchanged.
-        DlgColore.Color = System.Drawing.ColorTranslator.FromOle(ColorBattl)
-        DlgColore.ShowDialog()
-        ColPers(15) = CRgb(0)
-        ColRed = DlgColore.Color.R
-        ColGreen = DlgColore.Color.G
-        ColBlu = DlgColore.Color.B
-        ' RGB packs red + green*256 + blue*65536, the OLE layout FromOle reads: red 255, green
-        ' 128, blue 0 gives 33023.
-        ColorBattl = RGB(ColRed, ColGreen, ColBlu)
+        ' Lets the user pick the chart colour.
+        ColorBattl = Scegli_Colore(ColorBattl)
         Ctrl_Dati_e_Carica_Grafico(0, 0)
-        ' The dialog returns 16 custom colours, and all of them, including any the user added, are
-        ' copied back before saving.
-        For i = 0 To 15
-            ColPers(i) = DlgColore.CustomColors(i)
-        Next i
-        Salva_Dati_Vari_Tab1()
     End Sub
     '-----------------------------------------------------------------------------------------
     Private Sub BtnStor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnStor.Click

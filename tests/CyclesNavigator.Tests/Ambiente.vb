@@ -44,12 +44,17 @@ Public Module Ambiente
 
     ''' <summary>Answers the next modal window (message box or dialog) with the given result.</summary>
     Public Sub Rispondi(ByVal Risposta As DialogResult)
+        Rispondi_Con(Sub(F) F.DialogResult = Risposta)
+    End Sub
+
+    ''' <summary>Runs Azione on the next modal window once it is open.</summary>
+    Public Sub Rispondi_Con(ByVal Azione As Action(Of Form))
         Dim T As New Windows.Forms.Timer With {.Interval = 100}
         AddHandler T.Tick, Sub()
                                For Each F As Form In Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
                                    If F.Modal Then
                                        T.Stop()
-                                       F.DialogResult = Risposta
+                                       Azione(F)
                                        Exit For
                                    End If
                                Next
