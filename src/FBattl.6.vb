@@ -33,6 +33,7 @@ Partial Public Class FBattl
         CmbSotPanel.Visible = False
         CmbSotLabel.Text = NomeSot(NSot)
         Carica_Combo_Dati_Battleplan()
+        If NBattl = 0 Then CmbTracyLabel.Text = "Battleplan"
         CmbTracyLabel.Visible = True
         CmbTracyBtn.Visible = True
         CmbTracyPanel.Visible = False
