@@ -16,6 +16,9 @@ Module MSocket
         Catch ex As Exception
             ClientSocket.Close()
             MessageBox.Show("errore nella connessione sock con il server")
+            OnLineAutorizzato = 2
+            FLogin.BtnOnLine.Visible = True
+            FLogin.BtnOffLine.Visible = True
         End Try
     End Sub
 

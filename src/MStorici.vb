@@ -192,10 +192,11 @@ Module MStorici
                             GiornoMsec = CStr(CDate(Hour(Trim(DrSql("DataOra"))) & ":" & Minute(Trim(DrSql("DataOra"))))) 'recupera ora e min
                         Else
                             ' Non-US settings keep "dd/MM/", the two-digit year and "HH:mm". E.g.
-                            ' "05/03/2012 14.30.00" gives "05/03/12" and "14:30". This relies on
-                            ' the zero-padded 19-character form.
+                            ' "05/03/2012 14.30.00" gives "05/03/12" and "14:30". The date relies on
+                            ' the zero-padded form; the time comes from the value, as a row at midnight
+                            ' reads as the date alone.
                             DtUltimoVal = Trim(DrSql("DataOra")).Substring(0, 6) & Trim(DrSql("DataOra")).Substring(8, 2) 'prende i primi 6 caratteri e le ultime 2 cifre dell'anno
-                            GiornoMsec = Replace(Trim(DrSql("DataOra")).Substring(11, 5), ".", ":") 'prende 5 caratteri partendo dall'11 (GiornoMsec)
+                            GiornoMsec = Replace(Format(DrSql("DataOra"), "HH:mm"), ".", ":") 'ora e minuti (a mezzanotte il testo della data non ha l'ora)
                         End If
                     End If
 
@@ -396,6 +397,9 @@ Module MStorici
 
 
                 'Aggiorna storico locale con dati da Sql------------------------------------------------
+                EsistDtPrimoGiPar = False
+                IndDtPrimoGiPar = 0
+                CtrlDataVuota = ""
                 If ForzaturaScaricoDatiCompleto = False Then
                     'Verifica e recupera la data dell'ultimo record locale
                     If StorLoc(Sot, Tf, 5000, 1) <> "" And StorLoc(Sot, Tf, 5000, 2) <> "" Then
@@ -565,7 +569,7 @@ Module MStorici
                             GiornoMsec = CStr(CDate(Hour(Trim(DrSql("DataOra"))) & ":" & Minute(Trim(DrSql("DataOra"))))) 'recupera ora e min
                         Else
                             DtUltimoVal = Trim(DrSql("DataOra")).Substring(0, 6) & Trim(DrSql("DataOra")).Substring(8, 2) 'prende i primi 6 caratteri e le ultime 2 cifre dell'anno
-                            GiornoMsec = Replace(Trim(DrSql("DataOra")).Substring(11, 5), ".", ":") 'prende 5 caratteri partendo dall'11 (GiornoMsec)
+                            GiornoMsec = Replace(Format(DrSql("DataOra"), "HH:mm"), ".", ":") 'ora e minuti (a mezzanotte il testo della data non ha l'ora)
                         End If
                     End If
 
