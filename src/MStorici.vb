@@ -713,7 +713,7 @@ Module MStorici
                                 Str = Split(CType(Vet(0), String), ":")
                                 Ora = CType(Str(0), String)
                                 MinSec = CType(Str(1), String)
-                                AMP = CType(Vet(1), String)
+                                AMP = CType(Vet(UBound(Vet)), String) 'un orario senza AM/PM (dagli ultimi record) resta com'e'
                                 If AMP = "PM" And Ora <> 12 Then Ora = CType(Ora, Double) + 12
                                 If AMP = "AM" And Ora = 12 Then Ora = CType(Ora, Double) - 12
                                 If Len(Ora) = 1 Then Ora = "0" & Ora

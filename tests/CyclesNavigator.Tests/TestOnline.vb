@@ -16,6 +16,7 @@ Public Class TestOnline
     Private Shared ReadOnly Db As String = Path.Combine(Path.GetTempPath(), "cn-online-" & Process.GetCurrentProcess().Id & ".sqlite")
     Private Shared Sql As ServerSql
     Private Shared ReadOnly Inv As CultureInfo = CultureInfo.InvariantCulture
+    Private Shared ReadOnly Tempi(5)() As Date
     Private Lato As NetworkStream
     Private ReadOnly Ricevuto As New StringBuilder
 
@@ -40,7 +41,7 @@ Public Class TestOnline
     ''' <summary>
     ''' The server's history over fresh local files (Scrivi_Storici): each table holds the last
     ''' QtaDatiStor(Tf) bars of the files and Nuove(Tf) newer ones, UltimeChiusure the bar after.
-    ''' Bar i closes at Chiusura(i) with volume 100 + i Mod 50, as in the files.
+    ''' Bar i, at Tempi(Tf)(i), closes at Chiusura(i) with volume 100 + i Mod 50, as in the files.
     ''' </summary>
     Private Shared Sub Storici_Locali_e_Server(ByVal Nuove() As Integer)
         Dim Minuti() As Integer = {0, 1, 5, 15, 60, 1440}
@@ -51,9 +52,11 @@ Public Class TestOnline
             Dim Righe As New List(Of Object())
             Dim Linee() As String = File.ReadAllLines(Archivi & "S1_" & Tf & ".txt")
             Dim T As Date
+            ReDim Tempi(Tf)(QtMaxStor + Nuove(Tf) + 1)
             For i As Integer = QtMaxStor - QtaDatiStor(Tf) + 1 To QtMaxStor + Nuove(Tf) + 1
                 Dim Vet() As String = Linee(Math.Min(i, QtMaxStor) - 1).Split(";"c)
                 T = If(i <= QtMaxStor, Date.ParseExact(Vet(1) & " " & Vet(2), "dd/MM/yy HH:mm", Inv), T.AddMinutes(Minuti(Tf)))
+                Tempi(Tf)(i) = T
                 If i <= QtMaxStor + Nuove(Tf) Then
                     Righe.Add({T.ToString("yyyy-MM-dd HH:mm:ss", Inv), Chiusura(i), 100 + i Mod 50})
                 Else
@@ -73,6 +76,28 @@ Public Class TestOnline
     End Sub
 
     ''' <summary>Each window of history (slots 5000 back to 4001) holds bars Ultima - 999 to Ultima.</summary>
+    ''' <summary>Every local file has QtMaxStor lines, the window's (but the newest) as Salva_Storici_in_Locale writes bars Ultima - 999 on.</summary>
+    Private Shared Sub Verifica_File(ByVal Ultima() As Integer)
+        For Sot As Integer = 1 To QtSot
+            For Tf As Integer = 1 To QtTF
+                Dim Linee() As String = File.ReadAllLines(Archivi & "S" & Sot & "_" & Tf & ".txt")
+                Dim U As Integer = Ultima(Tf), T As Integer = Tf
+                Dim Attese = Enumerable.Range(QtMaxStor - QtaDatiStor(Tf) + 1, QtaDatiStor(Tf) - 1).Select(Function(N) N & ";" & Tempi(T)(N + U - QtMaxStor).ToString("dd/MM/yy;HH:mm;", Inv) & Chiusura(N + U - QtMaxStor).ToString(Inv) & ";" & (100 + (N + U - QtMaxStor) Mod 50))
+                Assert.Equal(QtMaxStor, Linee.Length)
+                Assert.Equal(Attese, Linee.Skip(QtMaxStor - QtaDatiStor(Tf)).Take(QtaDatiStor(Tf) - 1))
+            Next
+        Next
+    End Sub
+
+    ''' <summary>Back to the offline start's history, with SQL closed.</summary>
+    Private Shared Sub Ripristina()
+        SuGui(Sub()
+                  Cnn.Close()
+                  Scrivi_Storici(Archivi)
+                  Carica_Storico_Offline()
+              End Sub)
+    End Sub
+
     Private Shared Sub Verifica_Storici(ByVal Ultima() As Integer)
         SuGui(Sub() Verifica_Finestre(Ultima))
     End Sub
@@ -187,13 +212,12 @@ Public Class TestOnline
         File.Delete(Archivi & "S7_1.txt")
         Try
             Assert.Empty(Con_Messaggi(Sub() Carica_Tutti_Storico_Sql()))
+            Dim Ultima() As Integer = Nuove.Select(Function(N) QtMaxStor + N + 1).ToArray()
+            Verifica_Storici(Ultima)
+            Verifica_File(Ultima)
         Finally
-            SuGui(Sub() Cnn.Close())
+            Ripristina()
         End Try
-        Dim Ultima() As Integer = Nuove.Select(Function(N) QtMaxStor + N + 1).ToArray()
-        Verifica_Storici(Ultima)
-        SuGui(Sub() Carica_Storico_Offline())
-        Verifica_Storici(Ultima)
     End Sub
 
     <Fact>
@@ -206,12 +230,12 @@ Public Class TestOnline
         ForzaturaScaricoDatiCompleto = True
         Try
             Assert.Empty(Con_Messaggi(Sub() Carica_Tutti_Storico_Sql()))
+            Verifica_Storici(Enumerable.Repeat(QtMaxStor + 1, QtTF + 1).ToArray())
+            Verifica_File(Enumerable.Repeat(QtMaxStor + 1, QtTF + 1).ToArray())
         Finally
             ForzaturaScaricoDatiCompleto = False
-            SuGui(Sub() Cnn.Close())
+            Ripristina()
         End Try
-        Verifica_Storici(Enumerable.Repeat(QtMaxStor + 1, QtTF + 1).ToArray())
-        Assert.Equal(QtMaxStor, File.ReadAllLines(Archivi & "S3_4.txt").Length)
     End Sub
 
     <Fact>
@@ -310,6 +334,63 @@ Public Class TestOnline
                       Chiudi_Battl()
                       MyProject.Forms.FStorico.Close()
                   End Sub)
+            Ripristina()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Scarico_con_Impostazioni_US_Scrive_i_File_Giorno_Prima()
+        Avvia_Offline()
+        Dim Nuove() As Integer = {0, 50, 50, 50, 50, 50}
+        Storici_Locali_e_Server(Nuove)
+        Try
+            Assert.Empty(Con_Messaggi(Sub()
+                                          Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
+                                          Impostazioni_Internazionali()
+                                          Carica_Tutti_Storico_Sql()
+                                      End Sub))
+            Verifica_File(Nuove.Select(Function(N) QtMaxStor + N + 1).ToArray())
+        Finally
+            SuGui(Sub()
+                      Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("it-IT")
+                      Impostazioni_Internazionali()
+                  End Sub)
+            Ripristina()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Ultima_Chiusura_Entra_nello_Slot_5000_Solo_se_Piu_Recente()
+        Avvia_Offline()
+        Try
+            SuGui(Sub()
+                      For Sot As Integer = 1 To QtSot
+                          For Tf As Integer = 1 To QtTF
+                              For K As Integer = 1 To QtTpDatiSto
+                                  UltimiRec(Sot, Tf, K) = Stor(Sot, Tf, QtMaxStor, K)
+                              Next
+                          Next
+                      Next
+                      ' Newer across the year's end, though older as text.
+                      Stor(1, 1, QtMaxStor, 1) = "31/12/26"
+                      Dim Nuovo() As Object = {Nothing, "04/01/2027", "09:00", "1234,5", "77"}
+                      For K As Integer = 1 To QtTpDatiSto
+                          UltimiRec(1, 1, K) = Nuovo(K)
+                      Next
+                      Dim Prima = Enumerable.Range(0, QtMaxStor + 1).Select(Function(i) Stor(1, 1, i, 3)).ToArray()
+                      Aggiorna_Storico_con_Ultimi_Record_da_Sql()
+                      For Sot As Integer = 1 To QtSot
+                          For Tf As Integer = 1 To QtTF
+                              Assert.Equal(Sot = 1 And Tf = 1, CtrlAggSotTfUltRec(Sot, Tf))
+                          Next
+                      Next
+                      Dim Primo As Integer = QtMaxStor - QtaDatiStor(1) + 1
+                      Assert.Equal(Prima.Skip(Primo + 1).Take(QtaDatiStor(1) - 1), Enumerable.Range(Primo, QtaDatiStor(1) - 1).Select(Function(i) Stor(1, 1, i, 3)))
+                      Assert.Equal(Prima(Primo - 1), Stor(1, 1, Primo - 1, 3))
+                      Assert.Equal(Nuovo.Skip(1), Enumerable.Range(1, QtTpDatiSto).Select(Function(K) Stor(1, 1, QtMaxStor, K)))
+                  End Sub)
+        Finally
+            Ripristina()
         End Try
     End Sub
 
