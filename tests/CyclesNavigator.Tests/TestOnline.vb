@@ -98,19 +98,18 @@ Public Class TestOnline
               End Sub)
     End Sub
 
+    ''' <summary>Each window of Stor (slots 5000 back to 4001) closes as bars Ultima(Tf) back to Ultima(Tf) - 999.</summary>
     Private Shared Sub Verifica_Storici(ByVal Ultima() As Integer)
-        SuGui(Sub() Verifica_Finestre(Ultima))
-    End Sub
-
-    Private Shared Sub Verifica_Finestre(ByVal Ultima() As Integer)
-        For Sot As Integer = 1 To QtSot
-            For Tf As Integer = 1 To QtTF
-                Dim S As Integer = Sot, T As Integer = Tf
-                Dim Attese = Enumerable.Range(0, QtaDatiStor(Tf)).Select(Function(j) Chiusura(Ultima(Tf) - j))
-                Dim Lette = Enumerable.Range(0, QtaDatiStor(Tf)).Select(Function(j) Val(Replace(CStr(Stor(S, T, QtMaxStor - j, 3)), ",", ".")))
-                Assert.Equal(Attese.Prepend(Sot * 10 + Tf), Lette.Prepend(Sot * 10 + Tf))
-            Next
-        Next
+        SuGui(Sub()
+                  For Sot As Integer = 1 To QtSot
+                      For Tf As Integer = 1 To QtTF
+                          Dim S As Integer = Sot, T As Integer = Tf
+                          Dim Attese = Enumerable.Range(0, QtaDatiStor(Tf)).Select(Function(j) Chiusura(Ultima(T) - j))
+                          Dim Lette = Enumerable.Range(0, QtaDatiStor(Tf)).Select(Function(j) Val(Replace(CStr(Stor(S, T, QtMaxStor - j, 3)), ",", ".")))
+                          Assert.Equal(Attese.Prepend(Sot * 10 + Tf), Lette.Prepend(Sot * 10 + Tf)) ' the first item names the table
+                      Next
+                  Next
+              End Sub)
     End Sub
 
     ''' <summary>
@@ -223,15 +222,16 @@ Public Class TestOnline
     <Fact>
     Public Sub Scarico_Completo_Prende_Tutto_dal_Server()
         Avvia_Offline()
-        Storici_Locali_e_Server({0, 0, 0, 0, 0, 0})
+        Dim Ultima() As Integer = {0, 5001, 5001, 5001, 5011, 5001} ' 1h's new bars reach midnight
+        Storici_Locali_e_Server(Ultima.Select(Function(U) Math.Max(U - QtMaxStor - 1, 0)).ToArray())
         For Each F As String In Directory.GetFiles(Archivi, "S*.txt")
             File.WriteAllText(F, "")
         Next
         ForzaturaScaricoDatiCompleto = True
         Try
             Assert.Empty(Con_Messaggi(Sub() Carica_Tutti_Storico_Sql()))
-            Verifica_Storici(Enumerable.Repeat(QtMaxStor + 1, QtTF + 1).ToArray())
-            Verifica_File(Enumerable.Repeat(QtMaxStor + 1, QtTF + 1).ToArray())
+            Verifica_Storici(Ultima)
+            Verifica_File(Ultima)
         Finally
             ForzaturaScaricoDatiCompleto = False
             Ripristina()
