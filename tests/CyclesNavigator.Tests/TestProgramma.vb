@@ -62,7 +62,7 @@ Public Class TestProgramma
                   Assert.True(MBattl(2, 0) > 0)
                   Assert.Equal("Data Inizio Ciclo: " & Format(CDate(Stor(2, 3, QtMaxStor - 20, 1) & " " & Stor(2, 3, QtMaxStor - 20, 2)), FormatDataOra), B.LblDataInizCiclo.Text)
                   Assert.Equal("Tempi 3", B.CmbTempiLabel.Text)
-                  Dim V As FBattl = Apri_Battl(5)
+                  Dim V As FBattl = Apri_Battl(15)
                   Assert.True(V.CmbSotPanel.Visible)
                   Assert.Equal(QtSot, V.CmbSotListBox.Items.Count)
                   Assert.False(V.PanGraf.Visible)
@@ -74,11 +74,11 @@ Public Class TestProgramma
     Public Sub Filtro_Disposizioni_Storico_E_Colori_Della_Finestra_Principale()
         Avvia_Offline()
         SuGui(Sub()
-                  Apri_Battl(5)
+                  Apri_Battl(15)
                   F.FMdi.TSCmbSott.SelectedIndex = 2
                   Dim Titoli = F.FMdi.MdiChildren.Select(Function(X) X.Text).ToList()
                   Assert.Contains("  Battl. 2 ", Titoli)
-                  Assert.DoesNotContain("  Battl. 5 ", Titoli)
+                  Assert.DoesNotContain("  Battl. 15 ", Titoli)
                   F.FMdi.TSCmbSott.SelectedIndex = 0
                   Dim Finestre = F.FMdi.MdiChildren.OfType(Of FBattl)().ToList()
                   Assert.Equal(QtFormBattl, Finestre.Count)

@@ -8,25 +8,25 @@ Public Class TestRegole
         Avvia_Offline()
         SuGui(Sub()
                   ' Decimal comma of the Italian culture, and the switches kept in their ranges.
-                  Salva_Dati_Battleplan_dei_Form(9, 3, 5, 2, 1, -4, 90, 1.41, 65280, 9, 30, 130, 0, 2, 6, 1, 3, 5, 1, 4, 20, "11/12/26 17:00", 5, 7, 3, 0)
+                  Salva_Dati_Battleplan_dei_Form(17, 3, 5, 2, 1, -4, 90, 1.41, 65280, 9, 30, 130, 0, 2, 6, 1, 3, 5, 1, 4, 20, "11/12/26 17:00", 5, 7, 3, 0)
                   Carica_Dati_Battleplan_dei_Form()
-                  Assert.Equal(1.41, CDbl(DatiBattlForm(9, 7)))
+                  Assert.Equal(1.41, CDbl(DatiBattlForm(17, 7)))
                   Assert.Equal({3, 5, 2, 1, -4, 90, 65280, 30, 2, 3, 4, 1, 0, 0, 0}, _
-                               {1, 2, 3, 4, 5, 6, 8, 10, 13, 16, 19, 22, 23, 24, 25}.Select(Function(C) CInt(DatiBattlForm(9, C))).ToArray())
-                  Assert.Equal("11/12/26 17:00", DatiBattlForm(9, 21))
-                  Assert.Equal("EURO STOXX", DatiBattlForm(9, 0))
+                               {1, 2, 3, 4, 5, 6, 8, 10, 13, 16, 19, 22, 23, 24, 25}.Select(Function(C) CInt(DatiBattlForm(17, C))).ToArray())
+                  Assert.Equal("11/12/26 17:00", DatiBattlForm(17, 21))
+                  Assert.Equal("EURO STOXX", DatiBattlForm(17, 0))
 
                   ' Column 28 is read by position, the others by name.
-                  Indicatore(28, 9, 0, 0) = True : Salva_Dati_Indicatori(28, 9)
-                  Indicatore(46, 9, 0, 0) = True : Salva_Dati_Indicatori(46, 9)
-                  Indicatore(28, 9, 0, 0) = False : Indicatore(46, 9, 0, 0) = False
+                  Indicatore(28, 17, 0, 0) = True : Salva_Dati_Indicatori(28, 17)
+                  Indicatore(46, 17, 0, 0) = True : Salva_Dati_Indicatori(46, 17)
+                  Indicatore(28, 17, 0, 0) = False : Indicatore(46, 17, 0, 0) = False
                   Carica_Dati_Indicatori()
-                  Assert.True(Indicatore(28, 9, 0, 0) And Indicatore(46, 9, 0, 0))
+                  Assert.True(Indicatore(28, 17, 0, 0) And Indicatore(46, 17, 0, 0))
 
-                  Salva_Dati_Coord_Form_Dei_Battleplan(9, 1, 12, 34, 300, 700)
+                  Salva_Dati_Coord_Form_Dei_Battleplan(17, 1, 12, 34, 300, 700)
                   Carica_Dati_Coord_Form_Dei_Battleplan()
-                  Assert.Equal({1.0, 12, 34, 300, 700}, Enumerable.Range(1, 5).Select(Function(C) CoordFormBattl(9, C)).ToArray())
-                  Salva_Dati_Coord_Form_Dei_Battleplan(9, 0, 12, 34, 300, 700)
+                  Assert.Equal({1.0, 12, 34, 300, 700}, Enumerable.Range(1, 5).Select(Function(C) CoordFormBattl(17, C)).ToArray())
+                  Salva_Dati_Coord_Form_Dei_Battleplan(17, 0, 12, 34, 300, 700)
               End Sub)
     End Sub
 
@@ -56,16 +56,16 @@ Public Class TestRegole
     Public Sub Passi_Fermi_Ai_Limiti_E_Matrice_Del_Ciclo()
         Avvia_Offline()
         SuGui(Sub()
-                  Salva_Piano(11, 5, 8)
+                  Salva_Piano(18, 5, 8)
                   Carica_Dati_Battleplan_dei_Form()
-                  Dim B As FBattl = Apri_Battl(11)
+                  Dim B As FBattl = Apri_Battl(18)
                   ' 3 cycles of 36 bars, two levels of subcycles half as long: 3 + 6 + 12 arcs.
-                  Assert.Equal(21.0, MBattl(11, 0))
+                  Assert.Equal(21.0, MBattl(18, 0))
                   B.TxtTend.Text = "Tend. 10"
                   B.BtnTendP.PerformClick()
                   Assert.Equal("Tend. 10", B.TxtTend.Text)
                   ' The third main arc ends three cycles on, raised by the trend.
-                  Assert.Equal(3.0, MBattl(11, 6 * 3 - 2), 6)
+                  Assert.Equal(3.0, MBattl(18, 6 * 3 - 2), 6)
                   Evento(B.TxtTend, "OnDoubleClick")
                   B.TxtProp.Text = "Prop. 1,5"
                   B.BtnPropM.PerformClick()
