@@ -11,69 +11,18 @@ Imports System.Text
 Imports System.Threading
 
 Public Class ServerLicenza
+    Inherits ServerTcp
 
     Public Const TestoRifiuto As String = "Licenza non valida: server di prova, nessuna autorizzazione."
-
-    Private ascoltatore As TcpListener
-    Private filoAscolto As Thread
-    Private fermato As Boolean = False
-    Private ReadOnly clienti As New List(Of TcpClient)
-
-    Public ReadOnly Property Porta As Integer
-        Get
-            Return CType(ascoltatore.LocalEndpoint, IPEndPoint).Port
-        End Get
-    End Property
 
     ''' <summary>Avvia l'ascolto su 127.0.0.1:porta (0 = porta libera qualsiasi) in un thread di sfondo.</summary>
     Public Shared Function Avvia(porta As Integer) As ServerLicenza
         Dim s As New ServerLicenza()
-        s.ascoltatore = New TcpListener(IPAddress.Loopback, porta)
-        ' permette di riavviare subito sulla stessa porta (socket chiusi in TIME_WAIT)
-        s.ascoltatore.Server.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, True)
-        s.ascoltatore.Start()
-        s.filoAscolto = New Thread(AddressOf s.CicloAscolto)
-        s.filoAscolto.IsBackground = True
-        s.filoAscolto.Name = "ServerLicenza"
-        s.filoAscolto.Start()
+        s.Ascolta(porta, "ServerLicenza")
         Return s
     End Function
 
-    Public Sub Ferma()
-        fermato = True
-        Try
-            ascoltatore.Stop()
-        Catch
-        End Try
-        SyncLock clienti
-            For Each c In clienti
-                Try
-                    c.Close()
-                Catch
-                End Try
-            Next
-            clienti.Clear()
-        End SyncLock
-    End Sub
-
-    Private Sub CicloAscolto()
-        Do While Not fermato
-            Dim cliente As TcpClient
-            Try
-                cliente = ascoltatore.AcceptTcpClient()
-            Catch
-                Exit Do
-            End Try
-            SyncLock clienti
-                clienti.Add(cliente)
-            End SyncLock
-            Dim t As New Thread(Sub() ServiCliente(cliente))
-            t.IsBackground = True
-            t.Start()
-        Loop
-    End Sub
-
-    Private Sub ServiCliente(cliente As TcpClient)
+    Protected Overrides Sub ServiCliente(cliente As TcpClient)
         Try
             cliente.NoDelay = True
             Dim flusso = cliente.GetStream()
@@ -107,14 +56,6 @@ Public Class ServerLicenza
             Loop
         Catch
             ' connessione interrotta dal client: nulla da fare
-        Finally
-            Try
-                cliente.Close()
-            Catch
-            End Try
-            SyncLock clienti
-                clienti.Remove(cliente)
-            End SyncLock
         End Try
     End Sub
 
