@@ -65,6 +65,14 @@ Public Module Ambiente
         T.Start()
     End Sub
 
+    ''' <summary>Answers a file dialog (Mono's) with a full file name.</summary>
+    Public Sub Rispondi_File(ByVal Nome As String)
+        Rispondi_Con(Sub(M)
+                         M.Controls.OfType(Of ComboBox)().First(Function(C) C.DropDownStyle <> ComboBoxStyle.DropDownList).Text = Nome
+                         M.Controls.OfType(Of Button)().First(Function(B) B.Text = "Save" Or B.Text = "Open").PerformClick()
+                     End Sub)
+    End Sub
+
     ''' <summary>
     ''' History files of QtMaxStor bars for every instrument and timeframe, in the layout that
     ''' Salva_Storici_in_Locale writes: a cycle of 90 bars over a slow rise.
@@ -104,6 +112,8 @@ Public Module Ambiente
                   For Each F As String In Directory.GetFiles(Cartella)
                       If Not F.EndsWith(".sql") Then File.Delete(F)
                   Next
+                  ' Mono's file dialogs fall back on the desktop folder when the one they remember is gone.
+                  Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
                   MyProject.Forms.FLogin.Show()
                   Scrivi_Storici(Cartella)
                   Salva_Piano(2, 2, 8)

@@ -76,13 +76,14 @@ Public Class TestBattleplan
                   Salva_Piano(16, 1, 4)
                   Carica_Dati_Battleplan_dei_Form()
                   Dim B As FBattl = Apri_Battl(16)
-                  Rispondi(DialogResult.OK)
+                  Dim Nome As String = Path.Combine(Path.GetTempPath(), "foto" & Guid.NewGuid().ToString("N") & ".jpg")
+                  Rispondi_File(Nome)
                   B.BtnFoto.PerformClick()
                   Assert.True(B.PicFotoGraf.Visible)
-                  Using Foto As Image = Image.FromFile(B.SaveFileDialog1.FileName)
+                  Using Foto As Image = Image.FromFile(Nome)
                       Assert.Equal(New Size(FBattlWidthMin, FBattlHeightMin), Foto.Size)
                   End Using
-                  File.Delete(B.SaveFileDialog1.FileName)
+                  File.Delete(Nome)
 
                   CType(B.Controls.Find("BtnMaxResize", True)(0), Button).PerformClick()
                   Assert.Equal(F_Mdi.Width - 45, B.Width)

@@ -25,14 +25,6 @@ Public Class TestDisegni
         Evento(G, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, CInt(P.X * G.Width / G.Image.Width), CInt(P.Y * G.Height / G.Image.Height), 0))
     End Sub
 
-    ''' <summary>Answers a file dialog (Mono's) with a full file name.</summary>
-    Private Shared Sub Rispondi_File(ByVal Nome As String)
-        Rispondi_Con(Sub(M)
-                         M.Controls.OfType(Of ComboBox)().First(Function(C) C.DropDownStyle <> ComboBoxStyle.DropDownList).Text = Nome
-                         M.Controls.OfType(Of Button)().First(Function(B) B.Text = "Save" Or B.Text = "Open").PerformClick()
-                     End Sub)
-    End Sub
-
     ''' <summary>Plan window N, made large, with instrument 1 and battleplan 8 chosen in its lists.</summary>
     Private Shared Function Apri(ByVal N As Integer, Optional ByVal Piano As Boolean = True) As FBattl
         CoordFormBattl(N, 4) = 500
