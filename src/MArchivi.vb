@@ -68,6 +68,7 @@ Module MArchivi
 
 
         Catch ex As Exception
+            If cnSIS IsNot Nothing Then cnSIS.Close()
             MessageBox.Show("Errore nel Caricamento dei Dati dei Battleplan")
         End Try
 
@@ -109,6 +110,7 @@ Module MArchivi
 
 
         Catch ex As Exception
+            If cnSIS IsNot Nothing Then cnSIS.Close()
             MessageBox.Show("Errore nel Salvataggio delle Coordinate Form del Battleplan")
         End Try
     End Sub
@@ -375,6 +377,7 @@ Module MArchivi
             ' Chiudo la connessione
             cnSIS.Close()
         Catch ex As Exception
+            If cnSIS IsNot Nothing Then cnSIS.Close()
             MessageBox.Show("Errore nel Caricamento dei Dati dei Battleplan")
         End Try
 
@@ -449,6 +452,7 @@ Module MArchivi
 
 
         Catch ex As Exception
+            If cnSIS IsNot Nothing Then cnSIS.Close()
             MessageBox.Show("Errore nel Salvataggio dei Dati del Battleplan")
 
         End Try
@@ -727,6 +731,7 @@ Module MArchivi
             Next
             cnSIS.Close()
         Catch ex As Exception
+            If cnSIS IsNot Nothing Then cnSIS.Close()
             MessageBox.Show("Errore nel Caricamento Indicatori dei Battleplan")
         End Try
     End Sub
@@ -778,6 +783,7 @@ Module MArchivi
 
 
         Catch ex As Exception
+            If cnSIS IsNot Nothing Then cnSIS.Close()
             MessageBox.Show("Errore nel Salvataggio dei Dati dell' Indicatore " & NInd)
         End Try
 
@@ -836,6 +842,7 @@ Module MArchivi
             ' Chiudo la connessione
             cnSIS.Close()
         Catch ex As Exception
+            If cnSIS IsNot Nothing Then cnSIS.Close()
             MessageBox.Show("Errore nel Caricamento dei Dati Vari")
         End Try
         'CARICAMENTO COMBCOLORI
@@ -877,6 +884,7 @@ Module MArchivi
             ' Chiudo la connessione
             cnSIS.Close()
         Catch ex As Exception
+            If cnSIS IsNot Nothing Then cnSIS.Close()
             MessageBox.Show("Errore nel Caricamento dei Dati Vari")
         End Try
 
@@ -925,6 +933,7 @@ Module MArchivi
 
 
         Catch ex As Exception
+            If cnSIS IsNot Nothing Then cnSIS.Close()
             MessageBox.Show("Errore nel Salvataggio dei Dati Vari1")
         End Try
     End Sub
@@ -965,6 +974,7 @@ Module MArchivi
 
 
         Catch ex As Exception
+            If cnSIS IsNot Nothing Then cnSIS.Close()
             MessageBox.Show("Errore nel Salvataggio dei Dati Vari2")
         End Try
     End Sub
@@ -1028,6 +1038,7 @@ Module MArchivi
             ' Chiudo la connessione
             cnSIS.Close()
         Catch ex As Exception
+            If cnSIS IsNot Nothing Then cnSIS.Close()
             MessageBox.Show("Errore nel Caricamento dei Dati User")
         End Try
 
@@ -1100,6 +1111,7 @@ Module MArchivi
 
 
         Catch ex As Exception
+            If cnSIS IsNot Nothing Then cnSIS.Close()
             MessageBox.Show("Errore nel Salvataggio dei Dati User")
         End Try
     End Sub
@@ -1230,6 +1242,7 @@ Module MArchivi
 
 
         Catch ex As Exception
+            If cnSIS IsNot Nothing Then cnSIS.Close()
             MessageBox.Show("Errore nel Caricamento dei Dati Linee")
         End Try
         'FINE CICLO
@@ -1297,6 +1310,7 @@ Module MArchivi
 
 
         Catch ex As Exception
+            If cnSIS IsNot Nothing Then cnSIS.Close()
             MessageBox.Show("Errore nel Salvataggio dei Dati delle Lineea ")
 
         End Try
@@ -1417,6 +1431,7 @@ Module MArchivi
             cnSIS.Close()
 
         Catch ex As Exception
+            If cnSIS IsNot Nothing Then cnSIS.Close()
             MessageBox.Show("Errore nel Caricamento dei Dati Distanze")
         End Try
         'FINE CICLO
@@ -1478,6 +1493,7 @@ Module MArchivi
             cnSIS.Close()
 
         Catch ex As Exception
+            If cnSIS IsNot Nothing Then cnSIS.Close()
             MessageBox.Show("Errore nel Salvataggio dei Dati delle Distanze")
         End Try
     End Sub
@@ -1592,6 +1608,7 @@ Module MArchivi
             cnSIS.Close()
 
         Catch ex As Exception
+            If cnSIS IsNot Nothing Then cnSIS.Close()
             MessageBox.Show("Errore nel Caricamento dei Dati Abc delle Scritte")
         End Try
         'FINE CICLO
@@ -1652,6 +1669,7 @@ Module MArchivi
             cnSIS.Close()
 
         Catch ex As Exception
+            If cnSIS IsNot Nothing Then cnSIS.Close()
             MessageBox.Show("Errore nel Salvataggio dei Dati Abc delle Scritte")
         End Try
     End Sub
@@ -1766,6 +1784,7 @@ Module MArchivi
             cnSIS.Close()
 
         Catch ex As Exception
+            If cnSIS IsNot Nothing Then cnSIS.Close()
             MessageBox.Show("Errore nel Caricamento dei Dati dei Fibonacci")
         End Try
         'FINE CICLO
@@ -1828,6 +1847,7 @@ Module MArchivi
 
 
         Catch ex As Exception
+            If cnSIS IsNot Nothing Then cnSIS.Close()
             MessageBox.Show("Errore nel Salvataggio dei Dati dei Fibonacci")
         End Try
     End Sub

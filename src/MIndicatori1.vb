@@ -163,10 +163,15 @@ Module MIndicatori1
                 Indicatore(5, NForm, 3, I) = XFin + (I - 1) * Correz
                 Application.DoEvents()
             Next
+            ' Slot 4 is summed afresh on every calculation.
+            For I = 0 To QtMaxStor
+                Indicatore(5, NForm, 4, I) = 0
+            Next
 
             For I = 1 To DatiBattlForm(NForm, 10)
-                ' Offset of this bar's value from the low, in cells.
-                QtaCelleVolume = (Stor(NSot, NumCol, QtMaxStor - I + 1, 3) - XFin) / Correz
+                ' Cell of this bar's value: whole cells from the low, plus 1, as the levels above
+                ' start at index 1 (the high falls in cell MaxVolume).
+                QtaCelleVolume = Int((Stor(NSot, NumCol, QtMaxStor - I + 1, 3) - XFin) / Correz) + 1
                 ' A rising bar fills cells from its own offset downward across the span it moved.
                 ' A falling bar fills cells upward from its offset.
                 If DifCellaValNext(I) > 0 Then
@@ -391,7 +396,7 @@ Module MIndicatori1
         If Indicatore(NInd, NForm, 0, 1) = False Then  'Inizializzazione
             CoordFin = QtMaxStor
             CoordIni = QtMaxStor - (QtaDatiStor(NumCol) - 1) + IndAllineazVel
-            For I = CoordFin To CoordIni Step -1
+            For I = CoordFin To CoordIni - 1 Step -1
                 'Per velocita
                 MediaCelle(I) = MediaCelleP.Skip(I - IndAllineazVel + 1).Take(IndAllineazVel).Average
                 Application.DoEvents()
@@ -580,7 +585,7 @@ Module MIndicatori1
             CoordFin = QtMaxStor
             CoordIni = QtMaxStor - (QtaDatiStor(NumCol) - 1) + Correz
 
-            For I = CoordFin To CoordIni Step -1
+            For I = CoordFin To CoordIni - 1 Step -1
                 MediaCelle(I) = MediaCelleP.Skip(I - Correz + 1).Take(Correz).Average
                 Application.DoEvents()
             Next
@@ -681,7 +686,7 @@ Module MIndicatori1
 
         CoordFin = QtMaxStor
         CoordIni = QtMaxStor - (QtaDatiStor(NumCol) - 1) + Correz
-        For I = CoordFin To CoordIni Step -1
+        For I = CoordFin To CoordIni - 1 Step -1
             MediaCelleP(I) = MediaCelleP_Media.Skip(I - Correz + 1).Take(Correz).Average
             Application.DoEvents()
         Next
@@ -792,6 +797,7 @@ Module MIndicatori1
                 Application.DoEvents()
             Next
 
+            CoordIni = QtMaxStor - (QtaDatiStor(NumCol) - 1) + LongVel
             For I = CoordFin To CoordIni Step -1
                 Indicatore(NInd, NForm, 3, I) = (MediaVel(I) - MediaCelle(I))
                 Application.DoEvents()
@@ -904,6 +910,7 @@ Module MIndicatori1
                 Application.DoEvents()
             Next
 
+            CoordIni = QtMaxStor - (QtaDatiStor(NumCol) - 1) + LongVel
             For I = CoordFin To CoordIni Step -1
                 ' 2 × short − long reflects the long average about the short one. Example: short
                 ' 105, long 100 gives 110.
@@ -1057,7 +1064,7 @@ Module MIndicatori1
         CoordIni = QtMaxStor - (QtaDatiStor(NumCol) - 1) + IndAllineaz
 
         ReDim MedVelCell(QtMaxStor)
-        For I = CoordFin To CoordIni Step -1
+        For I = CoordFin To CoordIni - 1 Step -1
             MedVelCell(I) = 0
 
             For J = 0 To IndAllineaz - 1
@@ -1229,7 +1236,7 @@ Module MIndicatori1
 
         ReDim MedVelCell(QtMaxStor)
 
-        For I = CoordFin To CoordIni Step -1
+        For I = CoordFin To CoordIni - 1 Step -1
             MedVelCell(I) = 0
             J = I
             For K = QtMaxStor To QtMaxStor - (Correz - 1) Step -1
@@ -1237,6 +1244,7 @@ Module MIndicatori1
                 J = J - 1
                 Application.DoEvents()
             Next
+            MedVelCell(I) = MedVelCell(I) / Correz
             Application.DoEvents()
         Next
 
@@ -1373,8 +1381,9 @@ Module MIndicatori1
         Next
 
         'E qui infine il mio Indicatore
+        ' Only over the range of the longer window, where both averages exist.
+        CoordIni = QtMaxStor - (QtaDatiStor(NumCol) - 1) + Correz1
         For I = CoordFin To CoordIni Step -1
-            ' The loop reuses the Correz2 range, the shorter of the two windows.
             Indicatore(NInd, NForm, 3, I) = (MedVelCell_New2(I) - MedVelCell_New1(I))
             Application.DoEvents()
         Next
@@ -1481,6 +1490,7 @@ Module MIndicatori1
         Next
 
         'E qui infine il mio Indicatore da tracciare con i suoi due opposti
+        CoordIni = QtMaxStor - (QtaDatiStor(NumCol) - 1) + Correz
         For I = CoordFin To CoordIni Step -1
             ' 2 × short − long, the same reflection as in NEW_Indicatore_Centrato.
             Indicatore(NInd, NForm, 3, I) = (2 * M_MedVelCell(I) - MedVelCell(I))

@@ -43,28 +43,29 @@ Module MSql
 
             Dim Istruzione As String = "SELECT * FROM " & DBTabRT
             Dim SqlComRT As New SqlCommand(Istruzione, Cnn)
-            Dim SqlReSotRT As SqlDataReader = SqlComRT.ExecuteReader()
+            Using SqlReSotRT As SqlDataReader = SqlComRT.ExecuteReader()
 
             Dim ContatoreSot As Integer
 
             For ContatoreSot = 0 To MVariabili.QtSot
-                SqlReSotRT.Read()
-                If Not IsNothing(SqlReSotRT.Item("SOTT")) Then MVariabili.SotRT(ContatoreSot, 1) = Trim(CType(SqlReSotRT.Item("SOTT"), String))
+                If Not SqlReSotRT.Read() Then Exit For
+                If Not IsDBNull(SqlReSotRT.Item("SOTT")) Then MVariabili.SotRT(ContatoreSot, 1) = Trim(CType(SqlReSotRT.Item("SOTT"), String))
                 If MVariabili.ImpInternaz = "US" Then
-                    If Not IsNothing(SqlReSotRT.Item("LAST")) Then MVariabili.SotRT(ContatoreSot, 2) = Replace(Trim(CType(SqlReSotRT.Item("LAST"), String)), ",", ".")
+                    If Not IsDBNull(SqlReSotRT.Item("LAST")) Then MVariabili.SotRT(ContatoreSot, 2) = Replace(Trim(CType(SqlReSotRT.Item("LAST"), String)), ",", ".")
                 Else
-                    If Not IsNothing(SqlReSotRT.Item("LAST")) Then MVariabili.SotRT(ContatoreSot, 2) = Trim(CType(SqlReSotRT.Item("LAST"), String))
+                    If Not IsDBNull(SqlReSotRT.Item("LAST")) Then MVariabili.SotRT(ContatoreSot, 2) = Trim(CType(SqlReSotRT.Item("LAST"), String))
                 End If
 
                 If MVariabili.ImpInternaz = "US" Then
-                    If Not IsNothing(SqlReSotRT.Item("VARIAZIONE")) Then MVariabili.SotRT(ContatoreSot, 3) = Replace(Trim(CType(SqlReSotRT.Item("VARIAZIONE"), String)), ",", ".")
+                    If Not IsDBNull(SqlReSotRT.Item("VARIAZIONE")) Then MVariabili.SotRT(ContatoreSot, 3) = Replace(Trim(CType(SqlReSotRT.Item("VARIAZIONE"), String)), ",", ".")
                 Else
-                    If Not IsNothing(SqlReSotRT.Item("VARIAZIONE")) Then MVariabili.SotRT(ContatoreSot, 3) = Trim(CType(SqlReSotRT.Item("VARIAZIONE"), String))
+                    If Not IsDBNull(SqlReSotRT.Item("VARIAZIONE")) Then MVariabili.SotRT(ContatoreSot, 3) = Trim(CType(SqlReSotRT.Item("VARIAZIONE"), String))
                 End If
 
-                If Not IsNothing(SqlReSotRT.Item("VOLUME")) Then MVariabili.SotRT(ContatoreSot, 4) = Trim(CType(SqlReSotRT.Item("VOLUME"), String))
+                If Not IsDBNull(SqlReSotRT.Item("VOLUME")) Then MVariabili.SotRT(ContatoreSot, 4) = Trim(CType(SqlReSotRT.Item("VOLUME"), String))
             Next ContatoreSot
             SqlReSotRT.Close()
+            End Using
 
             FMdi.ThreadSqlRealTime = Nothing
         Catch ex As Exception

@@ -182,7 +182,7 @@ Module MStorici
                 ' expects a row, so the stop row must be reached before the reader runs out.
                 For W = QtMaxStor To 1 Step -1
                     DrSql.Read()
-                    If IsNothing(DrSql("DataOra")) = False Then
+                    If IsDBNull(DrSql("DataOra")) = False Then
                         ComparaDtPrimoRec = Replace(Trim(DrSql("DataOra")), ".", ":") 'Controlla e sostituisce il punto con i : per evitare problemi
                         If ImpInternaz = "US" Then
                             DtUltimoVal = Trim(DrSql("DataOra")).Substring(0, 10) 'prende i primi 10 caratteri (dtUltimoValore = 10)  "02/11/2012"
@@ -200,14 +200,14 @@ Module MStorici
                         End If
                     End If
 
-                    If IsNothing(DrSql("DataOra")) = False Then Stor(Sot, Tf, W, 1) = DtUltimoVal
-                    If IsNothing(DrSql("DataOra")) = False Then Stor(Sot, Tf, W, 2) = GiornoMsec
+                    If IsDBNull(DrSql("DataOra")) = False Then Stor(Sot, Tf, W, 1) = DtUltimoVal
+                    If IsDBNull(DrSql("DataOra")) = False Then Stor(Sot, Tf, W, 2) = GiornoMsec
                     If ImpInternaz = "US" Then
-                        If IsNothing(DrSql("Chiusura")) = False Then Stor(Sot, Tf, W, 3) = Replace(Trim(DrSql("Chiusura")), ",", ".")
+                        If IsDBNull(DrSql("Chiusura")) = False Then Stor(Sot, Tf, W, 3) = Replace(Trim(DrSql("Chiusura")), ",", ".")
                     Else
-                        If IsNothing(DrSql("Chiusura")) = False Then Stor(Sot, Tf, W, 3) = Trim(DrSql("Chiusura"))
+                        If IsDBNull(DrSql("Chiusura")) = False Then Stor(Sot, Tf, W, 3) = Trim(DrSql("Chiusura"))
                     End If
-                    If IsNothing(DrSql("Volume")) = False Then Stor(Sot, Tf, W, 4) = Trim(DrSql("Volume"))
+                    If IsDBNull(DrSql("Volume")) = False Then Stor(Sot, Tf, W, 4) = Trim(DrSql("Volume"))
 
                     ' Stops at the QtaDatiStor(Tf)-th newest row, so at most that many slots are
                     ' written.
@@ -339,6 +339,7 @@ Module MStorici
                         LeggiFileStorLoc.Close()
                     End If
                 Catch ex As Exception
+                    If FileStorLoc IsNot Nothing Then FileStorLoc.Close()
                     System.Windows.Forms.MessageBox.Show("Errore nel Caricamento in Locale degli Storici, Potrebbero Essere Corrotti." & vbCrLf & vbCrLf & _
                                                          "Potrebbero Verificarsi dei Crash di Funzionamento di Cycles" & vbCrLf & _
                                                          "Si Consiglia di Connettersi Online per Scaricare e Ricostruire gli Storici")
@@ -562,7 +563,7 @@ Module MStorici
                 ComparaDtPrimoRec = ""
                 For W = QtMaxStor To 1 Step -1
                     DrSql.Read()
-                    If IsNothing(DrSql("DataOra")) = False Then
+                    If IsDBNull(DrSql("DataOra")) = False Then
                         ComparaDtPrimoRec = Replace(Trim(DrSql("DataOra")), ".", ":") 'Controlla e sostituisce il punto con i : per evitare problemi
                         If ImpInternaz = "US" Then
                             DtUltimoVal = Trim(DrSql("DataOra")).Substring(0, 10) 'prende i primi 10 caratteri (dtUltimoValore = 10)  "02/11/2012"
@@ -573,14 +574,14 @@ Module MStorici
                         End If
                     End If
 
-                    If IsNothing(DrSql("DataOra")) = False Then StorSql(Sot, Tf, W, 1) = DtUltimoVal
-                    If IsNothing(DrSql("DataOra")) = False Then StorSql(Sot, Tf, W, 2) = GiornoMsec
+                    If IsDBNull(DrSql("DataOra")) = False Then StorSql(Sot, Tf, W, 1) = DtUltimoVal
+                    If IsDBNull(DrSql("DataOra")) = False Then StorSql(Sot, Tf, W, 2) = GiornoMsec
                     If ImpInternaz = "US" Then
-                        If IsNothing(DrSql("Chiusura")) = False Then StorSql(Sot, Tf, W, 3) = Replace(Trim(DrSql("Chiusura")), ",", ".")
+                        If IsDBNull(DrSql("Chiusura")) = False Then StorSql(Sot, Tf, W, 3) = Replace(Trim(DrSql("Chiusura")), ",", ".")
                     Else
-                        If IsNothing(DrSql("Chiusura")) = False Then StorSql(Sot, Tf, W, 3) = Trim(DrSql("Chiusura"))
+                        If IsDBNull(DrSql("Chiusura")) = False Then StorSql(Sot, Tf, W, 3) = Trim(DrSql("Chiusura"))
                     End If
-                    If IsNothing(DrSql("Volume")) = False Then StorSql(Sot, Tf, W, 4) = Trim(DrSql("Volume"))
+                    If IsDBNull(DrSql("Volume")) = False Then StorSql(Sot, Tf, W, 4) = Trim(DrSql("Volume"))
 
                     ' Stops at the chosen start date. The slot it lands in becomes the join point
                     ' for the merge.
@@ -719,7 +720,7 @@ Module MStorici
                                 If Len(Ora) = 1 Then Ora = "0" & Ora
                                 If Len(MinSec) = 1 Then MinSec = "0" & MinSec
 
-                                M = Gg & "/" & Mt & "/" & Replace(Ar, "20", "")
+                                M = Gg & "/" & Mt & "/" & Right(Ar, 2)
                                 N = Ora & ":" & MinSec
                             Else
                                 M = Trim(CType(Stor(Sot, Tf, Index, 1), String))
@@ -735,6 +736,7 @@ Module MStorici
                     Next
                     File.Close()
                 Catch ex As Exception
+                    If File IsNot Nothing Then File.Close()
                     System.Windows.Forms.MessageBox.Show("Errore salva storico txt, sott " & Sot & " Tf " & Tf)
                 End Try
             Next
@@ -773,7 +775,7 @@ Module MStorici
         DrSql = ComandoSql.ExecuteReader()
         For Sot = 1 To QtSot
             DrSql.Read()
-            If IsNothing(DrSql("TF1m")) = False Then
+            If IsDBNull(DrSql("TF1m")) = False Then
                 Vet = Split(DrSql("TF1m"), ";")
                 If ImpInternaz = "US" Then
                     ' Under US settings the first two date parts swap places and are padded, e.g.
@@ -795,7 +797,7 @@ Module MStorici
                 UltimiRec(Sot, 1, 4) = Vet(3) 'Volume
             End If
 
-            If IsNothing(DrSql("TF5m")) = False Then
+            If IsDBNull(DrSql("TF5m")) = False Then
                 Vet = Split(DrSql("TF5m"), ";")
                 If ImpInternaz = "US" Then
                     VetDt = Split(Vet(0), "/")
@@ -803,18 +805,18 @@ Module MStorici
                     Dt = CType(VetDt(1), String)
                     Fld = CType(VetDt(2), String)
                     If Len(Pr) = 1 Then Pr = "0" & Pr
+                    If Len(Dt) = 1 Then Dt = "0" & Dt
                     UltimiRec(Sot, 2, 1) = Dt & "/" & Pr & "/" & Fld
                     UltimiRec(Sot, 2, 3) = Replace(Vet(2), ",", ".") 'Chiusura
                 Else
                     UltimiRec(Sot, 2, 1) = Vet(0) 'Data
                     UltimiRec(Sot, 2, 3) = Vet(2) 'Chiusura
                 End If
-                If Len(Dt) = 1 Then Dt = "0" & Dt
                 UltimiRec(Sot, 2, 2) = Vet(1) 'Ora
                 UltimiRec(Sot, 2, 4) = Vet(3) 'Volume
             End If
 
-            If IsNothing(DrSql("TF15m")) = False Then
+            If IsDBNull(DrSql("TF15m")) = False Then
                 Vet = Split(DrSql("TF15m"), ";")
                 If ImpInternaz = "US" Then
                     VetDt = Split(Vet(0), "/")
@@ -833,7 +835,7 @@ Module MStorici
                 UltimiRec(Sot, 3, 4) = Vet(3) 'Volume
             End If
 
-            If IsNothing(DrSql("TF1h")) = False Then
+            If IsDBNull(DrSql("TF1h")) = False Then
                 Vet = Split(DrSql("TF1h"), ";")
                 If ImpInternaz = "US" Then
                     VetDt = Split(Vet(0), "/")
@@ -852,7 +854,7 @@ Module MStorici
                 UltimiRec(Sot, 4, 4) = Vet(3) 'Volume
             End If
 
-            If IsNothing(DrSql("TF1d")) = False Then
+            If IsDBNull(DrSql("TF1d")) = False Then
                 Vet = Split(DrSql("TF1d"), ";")
                 If ImpInternaz = "US" Then
                     VetDt = Split(Vet(0), "/")

@@ -261,9 +261,14 @@ Public Class TestOnline
                       Assert.Equal("16/12/2026 10:15:00", MyProject.Forms.FMdi.LblDataOraSock.Text)
                       Assert.Equal(Col(2), Griglia.Rows(0).Cells(2).Style.ForeColor)
                   End Sub)
-            Esegui("UPDATE RealTime SET LAST = '999,75', VARIAZIONE = '1,5' WHERE SOTT = ?", {New Object() {NomeSot(1)}})
-            Assert.Empty(Con_Messaggi(Nothing, Function(T) CStr(Griglia.Rows(0).Cells(1).Value) = "999,75" And CStr(Griglia.Rows(0).Cells(2).Value) = "1,5"))
-            SuGui(Sub() Assert.Equal(Col(3), Griglia.Rows(0).Cells(2).Style.ForeColor))
+            ' A NULL keeps the value shown, and the rows after it go on refreshing.
+            Esegui("UPDATE RealTime SET LAST = '999,75', VARIAZIONE = '1,5', VOLUME = NULL WHERE SOTT = ?", {New Object() {NomeSot(1)}})
+            Esegui("UPDATE RealTime SET LAST = '1,25' WHERE SOTT = ?", {New Object() {NomeSot(QtSot)}})
+            Assert.Empty(Con_Messaggi(Nothing, Function(T) CStr(Griglia.Rows(0).Cells(1).Value) = "999,75" And CStr(Griglia.Rows(0).Cells(2).Value) = "1,5" And CStr(Griglia.Rows(QtSot - 1).Cells(1).Value) = "1,25"))
+            SuGui(Sub()
+                      Assert.Equal(Col(3), Griglia.Rows(0).Cells(2).Style.ForeColor)
+                      Assert.Equal("100", Griglia.Rows(0).Cells(3).Value)
+                  End Sub)
         Finally
             ' As FMdi and FLogin do when they close, before End.
             SuGui(Sub()
@@ -350,6 +355,12 @@ Public Class TestOnline
                                           Carica_Tutti_Storico_Sql()
                                       End Sub))
             Verifica_File(Nuove.Select(Function(N) QtMaxStor + N + 1).ToArray())
+            ' A bar of 2020 keeps its year.
+            Assert.Empty(Con_Messaggi(Sub()
+                                          Stor(1, 1, QtMaxStor, 1) = "12/11/2020"
+                                          Salva_Storici_in_Locale()
+                                      End Sub))
+            Assert.StartsWith(QtMaxStor & ";11/12/20;", File.ReadAllLines(Archivi & "S1_1.txt").Last())
         Finally
             SuGui(Sub()
                       Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("it-IT")

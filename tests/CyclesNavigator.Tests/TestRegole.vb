@@ -79,4 +79,57 @@ Public Class TestRegole
               End Sub)
     End Sub
 
+    ''' <summary>Ticks the item of an indicator list as a click does.</summary>
+    Private Shared Sub Spunta(ByVal Lista As CheckedListBox, ByVal Voce As String)
+        Lista.SelectedIndex = Lista.Items.IndexOf(Voce)
+        Evento(Lista, "OnClick")
+    End Sub
+
+    <Fact>
+    Public Sub Indicatori_Partono_dalla_Prima_Media_Completa()
+        Avvia_Offline()
+        SuGui(Sub()
+                  Salva_Piano(19, 2, 8)
+                  Carica_Dati_Battleplan_dei_Form()
+                  Dim B As FBattl = Apri_Battl(19)
+                  Spunta(B.CmbInd1CheckList, "Vel.Cicl.1 (1/2)")
+                  For Each Voce As String In {"Velocità Centr.1", "Oscill. Centr.1", "Indicatore Centr."}
+                      Spunta(B.CmbInd2CheckList, Voce)
+                  Next
+                  ' Closes within 3% of 1000: velocities and oscillator stay small, indicator 46 near the
+                  ' price, from the oldest bar of the window on.
+                  Dim Barre = Enumerable.Range(QtMaxStor - QtaDatiStor(3) + 1, QtaDatiStor(3))
+                  For Each NInd As Integer In {20, 36, 40}
+                      Assert.True(Barre.All(Function(i) Math.Abs(CDbl(Indicatore(NInd, 19, 3, i))) < 100 And Math.Abs(CDbl(Indicatore(NInd, 19, 5, i))) < 100), "Indicatore " & NInd)
+                  Next
+                  Assert.True(Barre.All(Function(i) CDbl(Indicatore(46, 19, 3, i)) < 1500))
+                  Chiudi_Battl()
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Volumi_al_Livello_del_Prezzo_Anche_Ricalcolati()
+        Avvia_Offline()
+        SuGui(Sub()
+                  Try
+                      ' A flat market over the last bars: one cell at 1000 holds all their volume.
+                      For i As Integer = QtMaxStor - 20 To QtMaxStor
+                          Stor(2, 3, i, 3) = 1000
+                      Next
+                      Salva_Piano(20, 2, 8)
+                      Carica_Dati_Battleplan_dei_Form()
+                      Dim B As FBattl = Apri_Battl(20)
+                      Spunta(B.CmbInd1CheckList, "Volumi")
+                      Dim Somma As Double = Enumerable.Range(QtMaxStor - 19, 20).Sum(Function(i) CDbl(Stor(2, 3, i, 4)))
+                      Assert.Equal({1.0, 1000, Somma}, {Indicatore(5, 20, 3, 0), Indicatore(5, 20, 3, 1), Indicatore(5, 20, 4, 1)}.Select(Function(X) CDbl(X)).ToArray())
+                      Evento(B.ChkIndicAdatt, "OnClick")
+                      Evento(B.ChkIndicAdatt, "OnClick")
+                      Assert.Equal(Somma, CDbl(Indicatore(5, 20, 4, 1)))
+                      Chiudi_Battl()
+                  Finally
+                      Carica_Storico_Offline()
+                  End Try
+              End Sub)
+    End Sub
+
 End Class
