@@ -42,6 +42,7 @@ Partial Public Class FBattl
         With Board
             .DrawRectangle(Penna, 1, 1, Width - 19, Height - 42)
         End With
+        Penna.Dispose() : Board.Dispose()
     End Sub
 
     Private Sub Salva_Coordinate_Form_Visibile()
@@ -284,6 +285,7 @@ Partial Public Class FBattl
         With Board
             .DrawRectangle(Penna, CLeft - 1, CTop - 1, CWidth, CHeight + 1)
         End With
+        Penna.Dispose() : Board.Dispose()
     End Sub
 
 

@@ -42,6 +42,7 @@ Partial Public Class FBattl
             Dim TemplateBianco As New Pen(ColorTranslator.FromOle(&HFF), BiancoSpessore)
             Objscreen.DrawRectangle(TemplateBianco, 0, 0, CmbSottocicliPanel.Width - 1, CmbSottocicliPanel.Height - 1)
             Objscreen.DrawRectangle(TemplateBianco, 0, 0, CmbSottocicliPanel.Width - 1, CmbSottocicliPanel.Height - 1)
+            Objscreen.Dispose() : TemplateBianco.Dispose()
         Else
             CmbSottocicliPanel.Visible = False
         End If
@@ -267,6 +268,7 @@ Partial Public Class FBattl
             Dim TemplateBianco As New Pen(ColorTranslator.FromOle(&HFF), BiancoSpessore)
             Objscreen.DrawRectangle(TemplateBianco, 0, 0, CmbInd1Panel.Width - 1, CmbInd1Panel.Height - 1)
             Objscreen.DrawRectangle(TemplateBianco, 0, 0, CmbInd1Panel.Width - 1, CmbInd1Panel.Height - 1)
+            Objscreen.Dispose() : TemplateBianco.Dispose()
         Else
             CmbInd1Panel.Visible = False
         End If
@@ -439,6 +441,7 @@ Partial Public Class FBattl
             Dim TemplateBianco As New Pen(ColorTranslator.FromOle(&HFF), BiancoSpessore)
             Objscreen.DrawRectangle(TemplateBianco, 0, 0, CmbInd2Panel.Width - 1, CmbInd2Panel.Height - 1)
             Objscreen.DrawRectangle(TemplateBianco, 0, 0, CmbInd2Panel.Width - 1, CmbInd2Panel.Height - 1)
+            Objscreen.Dispose() : TemplateBianco.Dispose()
         Else
             CmbInd2Panel.Visible = False
         End If

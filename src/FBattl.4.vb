@@ -172,23 +172,27 @@ Partial Public Class FBattl
         PicFotoGraf.Height = PanGraf.Height
         PicFotoGraf.Width = PanGraf.Width
         PicFotoGraf.BorderStyle = BorderStyle.None
-        PicFotoGraf.Image = copyRect(PanGraf, New RectangleF(0, 0, PicFotoGraf.Width, PicFotoGraf.Height)).Clone
+        Dim FotoPrec As Image = PicFotoGraf.Image
+        PicFotoGraf.Image = copyRect(PanGraf, New RectangleF(0, 0, PicFotoGraf.Width, PicFotoGraf.Height))
+        If FotoPrec IsNot Nothing Then FotoPrec.Dispose()
         PicFotoGraf.Visible = True
         ' The snapshot is always FBattlWidthMin by FBattlHeightMin, whatever the panel's size, so
         ' an enlarged chart is saved scaled down.
         cimg = New Bitmap(FBattlWidthMin, FBattlHeightMin)
         fgr = Graphics.FromImage(cimg)
         fgr.DrawImage(PicFotoGraf.Image, 0, 0, FBattlWidthMin, FBattlHeightMin)
+        fgr.Dispose()
         ' Slashes and colons from the date format are replaced with dots because Windows file
         ' names cannot contain them.
         SaveFileDialog1.FileName = Replace(Replace(Format(Now, FormatDataOra), "/", "."), ":", ".") + " " + CmbSotLabel.Text + " " + CmbTracyLabel.Text + " " + CmbTempiLabel.Text + " " + CmbSottocicliLabel.Text + " Tf " + NomeTF(NumTr)
         SaveFileDialog1.Filter = "Pictures (*.jpg)|*.jpg|All files (*.*)|*.*"
         SaveFileDialog1.Title = "Salva Foto Battleplan"
         ' Cancelling, or an empty name, saves nothing.
-        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
-        If SaveFileDialog1.FileName = "" Then Exit Sub
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then cimg.Dispose() : Exit Sub
+        If SaveFileDialog1.FileName = "" Then cimg.Dispose() : Exit Sub
         ' Written as JPEG even if the user picks another extension under All files.
         cimg.Save(SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Jpeg)
+        cimg.Dispose()
         Exit Sub
     End Sub
     '------------------------------------------------------------------

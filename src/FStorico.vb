@@ -96,6 +96,8 @@ Public Class FStorico
 
             MsfStor.Redraw = True
         Catch ex As Exception
+            ' An empty or unreadable slot ends the filling: the grid shows the rows written so far.
+            MsfStor.Redraw = True
         End Try
     End Sub
 
