@@ -1266,4 +1266,57 @@ Partial Class FBattl
 
     End Sub
 
+    Friend WithEvents HScGraf As System.Windows.Forms.HScrollBar
+    Friend WithEvents ColorDialog As System.Windows.Forms.ColorDialog
+    Friend WithEvents LblTermineAlCiclo As System.Windows.Forms.Label
+    Friend WithEvents LblDataCicloInizDa As System.Windows.Forms.Label
+    Friend WithEvents LblDataFineCiclo As System.Windows.Forms.Label
+    Friend WithEvents LblDataInizCiclo As System.Windows.Forms.Label
+    Friend WithEvents VScGraf As System.Windows.Forms.VScrollBar
+    Friend WithEvents LblCoord As System.Windows.Forms.Label
+    Friend WithEvents PanGraf As System.Windows.Forms.Panel
+    Friend WithEvents GrafBattl As AxecGraphOcx.AxecGraph
+    Friend WithEvents PicFotoGraf As System.Windows.Forms.PictureBox
+    Friend WithEvents PanLinea As System.Windows.Forms.Panel
+    Friend WithEvents BtnLineaCanc As System.Windows.Forms.Button
+    Friend WithEvents BtnLineaCol As System.Windows.Forms.Button
+    Friend WithEvents BtnLineaDis As System.Windows.Forms.Button
+    Friend WithEvents BtnLinea As System.Windows.Forms.Button
+    Friend WithEvents PanDist As System.Windows.Forms.Panel
+    Friend WithEvents BtnDistCanc As System.Windows.Forms.Button
+    Friend WithEvents BtnDistDis As System.Windows.Forms.Button
+    Friend WithEvents BtnDistCol As System.Windows.Forms.Button
+    Friend WithEvents BtnDist As System.Windows.Forms.Button
+    Friend WithEvents PanAbc As System.Windows.Forms.Panel
+    Friend WithEvents BtnAbcDis As System.Windows.Forms.Button
+    Friend WithEvents BtnAbcCanc As System.Windows.Forms.Button
+    Friend WithEvents BtnAbcCol As System.Windows.Forms.Button
+    Friend WithEvents BtnAbc As System.Windows.Forms.Button
+    Friend WithEvents PanFibon As System.Windows.Forms.Panel
+    Friend WithEvents BtnFibonDis As System.Windows.Forms.Button
+    Friend WithEvents BtnFibon As System.Windows.Forms.Button
+    Friend WithEvents BtnFibonCol As System.Windows.Forms.Button
+    Friend WithEvents BtnFibonCanc As System.Windows.Forms.Button
+    Friend WithEvents PanScritta As System.Windows.Forms.Panel
+    Friend WithEvents BtnScriveGrafico As System.Windows.Forms.Button
+    Friend WithEvents TxtScriveGrafico As System.Windows.Forms.TextBox
+    Friend WithEvents BtnClosePanScritta As System.Windows.Forms.Button
+    Friend WithEvents PanBtn1 As System.Windows.Forms.Panel
+    Friend WithEvents BtnPunt As System.Windows.Forms.Button
+    Friend WithEvents BtnStor As System.Windows.Forms.Button
+    Friend WithEvents BtnFoto As System.Windows.Forms.Button
+    Friend WithEvents BtnColBattl As System.Windows.Forms.Button
+    Friend WithEvents LblCorrelaz As System.Windows.Forms.Label
+    Friend WithEvents CmbSotBtn As System.Windows.Forms.Button
+    Friend WithEvents CmbSotLabel As System.Windows.Forms.Label
+    Friend WithEvents ChkIndicAdatt As System.Windows.Forms.CheckBox
+    Friend WithEvents PanTrkCompSot As System.Windows.Forms.Panel
+    Friend WithEvents TrkCompSot As System.Windows.Forms.TrackBar
+    Friend WithEvents PanTrkExtDur As System.Windows.Forms.Panel
+    Friend WithEvents TrkExtDur As System.Windows.Forms.TrackBar
+    Friend WithEvents BtnPropP As System.Windows.Forms.Button
+    Friend WithEvents BtnPropM As System.Windows.Forms.Button
+    Friend WithEvents BtnDurP2 As System.Windows.Forms.Button
+    Friend WithEvents BtnDurP1 As System.Windows.Forms.Button
+    Friend WithEvents BtnDurM2 As System.Windows.Forms.Button
 End Class
