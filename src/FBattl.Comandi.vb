@@ -1,5 +1,3 @@
-Imports AxecGraphOcx
-
 Partial Public Class FBattl
     Inherits System.Windows.Forms.Form
 
@@ -11,16 +9,16 @@ Partial Public Class FBattl
         ' Shortens the cycle duration in slot 7 by 10, then redraws. The step is all or nothing:
         ' with a lower bound of 20 in slot 4 and a duration of 25, the value stays 25 rather than
         ' stopping at 20.
-        Dim Ndaum2, i As Integer
+        Dim Dur, i As Integer
         Dim DurIn As String
-        Dim NInd As Integer = 10
+        Dim Passo As Integer = 10
         '---------------------------------------------------------
-        If DBattl(NSot, NBattl, 7) >= (DBattl(NSot, NBattl, 4) + NInd) Then DBattl(NSot, NBattl, 7) = DBattl(NSot, NBattl, 7) - NInd
+        If DBattl(NSot, NBattl, 7) >= (DBattl(NSot, NBattl, 4) + Passo) Then DBattl(NSot, NBattl, 7) = DBattl(NSot, NBattl, 7) - Passo
         DurIn = ""
         ' Read back after the step, so the label shows the stored duration whether or not it
         ' changed.
-        Ndaum2 = DBattl(NSot, NBattl, 7)
-        Calcola_Tempo(Ndaum2, DurIn)
+        Dur = DBattl(NSot, NBattl, 7)
+        Calcola_Tempo(Dur, DurIn)
         TxtDur.Text = "Dur. " + DurIn
 
         Ritardo(1)
@@ -41,14 +39,14 @@ Partial Public Class FBattl
     '-------------------------------------------------------------------------------
     Private Sub BtnDurM1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnDurM1.Click
         ' Same as BtnDurM2 with a step of 1. A duration already at the slot 4 bound does not move.
-        Dim Ndaum1, i As Integer
+        Dim Dur, i As Integer
         Dim DurIn As String
-        Dim NInd As Integer = 1
+        Dim Passo As Integer = 1
         '---------------------------------------------------------
-        If DBattl(NSot, NBattl, 7) >= (DBattl(NSot, NBattl, 4) + NInd) Then DBattl(NSot, NBattl, 7) = DBattl(NSot, NBattl, 7) - NInd
+        If DBattl(NSot, NBattl, 7) >= (DBattl(NSot, NBattl, 4) + Passo) Then DBattl(NSot, NBattl, 7) = DBattl(NSot, NBattl, 7) - Passo
         DurIn = ""
-        Ndaum1 = DBattl(NSot, NBattl, 7)
-        Calcola_Tempo(Ndaum1, DurIn)
+        Dur = DBattl(NSot, NBattl, 7)
+        Calcola_Tempo(Dur, DurIn)
         TxtDur.Text = "Dur. " + DurIn
 
         Ritardo(1)
@@ -65,14 +63,14 @@ Partial Public Class FBattl
     Private Sub BtnDurP1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnDurP1.Click
         ' Lengthens the duration by 1. Slot 5 is the upper bound, and a step that would pass it is
         ' dropped whole.
-        Dim NDaum1, i As Integer
+        Dim Dur, i As Integer
         Dim DurIn As String
-        Dim NInd As Integer = 1
+        Dim Passo As Integer = 1
         '--------------------------------------------------------
-        If DBattl(NSot, NBattl, 7) <= (DBattl(NSot, NBattl, 5) - NInd) Then DBattl(NSot, NBattl, 7) = DBattl(NSot, NBattl, 7) + NInd
+        If DBattl(NSot, NBattl, 7) <= (DBattl(NSot, NBattl, 5) - Passo) Then DBattl(NSot, NBattl, 7) = DBattl(NSot, NBattl, 7) + Passo
         DurIn = ""
-        NDaum1 = DBattl(NSot, NBattl, 7)
-        Calcola_Tempo(NDaum1, DurIn)
+        Dur = DBattl(NSot, NBattl, 7)
+        Calcola_Tempo(Dur, DurIn)
         TxtDur.Text = "Dur. " + DurIn
         Ritardo(1)
         If Indicatore(1, NForm, 0, 0) = True Then
@@ -87,14 +85,14 @@ Partial Public Class FBattl
     '------------------------------------------------------------------
     Private Sub BtnDurP2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnDurP2.Click
         ' As BtnDurP1 with a step of 10: with slot 5 at 100, a duration of 95 stays 95.
-        Dim Ndaum2, i As Integer
+        Dim Dur, i As Integer
         Dim DurIn As String
-        Dim Nind As Integer = 10
+        Dim Passo As Integer = 10
         '------------------------------------------------------------
-        If DBattl(NSot, NBattl, 7) <= (DBattl(NSot, NBattl, 5) - Nind) Then DBattl(NSot, NBattl, 7) = DBattl(NSot, NBattl, 7) + Nind
+        If DBattl(NSot, NBattl, 7) <= (DBattl(NSot, NBattl, 5) - Passo) Then DBattl(NSot, NBattl, 7) = DBattl(NSot, NBattl, 7) + Passo
         DurIn = ""
-        Ndaum2 = DBattl(NSot, NBattl, 7)
-        Calcola_Tempo(Ndaum2, DurIn)
+        Dur = DBattl(NSot, NBattl, 7)
+        Calcola_Tempo(Dur, DurIn)
         TxtDur.Text = "Dur. " + DurIn
         Ritardo(1)
         If Indicatore(1, NForm, 0, 0) = True Then
@@ -125,7 +123,7 @@ Partial Public Class FBattl
 
     End Sub
     '-----------------------------------------------------------------
-    Private Sub BtnCancBattl_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnCancBattl.Click
+    Private Sub BtnCancBattl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnCancBattl.Click
         Avvia_Cancellazione_Tutti_Dati_Battleplan()
     End Sub
     '--------------------------------------------------------------------------------------
@@ -142,7 +140,7 @@ Partial Public Class FBattl
         End If
     End Sub
     '-------------------------------------------------------------------------------------
-    Private Sub BtnColBattl_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnColBattl.Click
+    Private Sub BtnColBattl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnColBattl.Click
         ' Lets the user pick the chart colour.
         ColorBattl = Scegli_Colore(ColorBattl)
         Ctrl_Dati_e_Carica_Grafico(0, 0)
@@ -164,7 +162,7 @@ Partial Public Class FBattl
         ' Saves a JPEG snapshot of the chart panel.
         Dim cimg As Bitmap
         Dim fgr As Graphics
-        Dim NumTr As Integer = DBattl(NSot, NBattl, 2)
+        Dim Tf As Integer = DBattl(NSot, NBattl, 2)
         ' The picture box is laid exactly over PanGraf, so the captured rectangle matches the
         ' panel.
         PicFotoGraf.Top = PanGraf.Top
@@ -184,7 +182,7 @@ Partial Public Class FBattl
         fgr.Dispose()
         ' Slashes and colons from the date format are replaced with dots because Windows file
         ' names cannot contain them.
-        SaveFileDialog1.FileName = Replace(Replace(Format(Now, FormatDataOra), "/", "."), ":", ".") + " " + CmbSotLabel.Text + " " + CmbTracyLabel.Text + " " + CmbTempiLabel.Text + " " + CmbSottocicliLabel.Text + " Tf " + NomeTF(NumTr)
+        SaveFileDialog1.FileName = Replace(Replace(Format(Now, FormatDataOra), "/", "."), ":", ".") + " " + CmbSotLabel.Text + " " + CmbTracyLabel.Text + " " + CmbTempiLabel.Text + " " + CmbSottocicliLabel.Text + " Tf " + NomeTF(Tf)
         SaveFileDialog1.Filter = "Pictures (*.jpg)|*.jpg|All files (*.*)|*.*"
         SaveFileDialog1.Title = "Salva Foto Battleplan"
         ' Cancelling, or an empty name, saves nothing.
@@ -281,9 +279,8 @@ Partial Public Class FBattl
     Private Sub Inizializza_PanCancDisegni()
         ' Opens a full-form panel listing this form's lines, distances, ABC labels and Fibonacci
         ' drawings, one grid each.
-        Dim NLine, i, NRow As Integer
-        NLine = 0
-        NRow = 12
+        Dim i, AltezzaRiga As Integer
+        AltezzaRiga = 12
         PanCancDisegni.Top = 0
         PanCancDisegni.Left = 0
         PanCancDisegni.Height = Me.Height
@@ -326,7 +323,7 @@ Partial Public Class FBattl
         DataGridFibon.Rows.Clear()
         DataGridFibon.Columns.Clear()
         ' Row height must be set before RowCount, so the new rows are created 12 pixels high.
-        DataGridLinee.RowTemplate.Height = NRow
+        DataGridLinee.RowTemplate.Height = AltezzaRiga
         ' Row 0 holds the heading and rows 1 to 10 the entries, so QtLineeDistanza, QtAbc and
         ' QtFibonacci must not exceed 10, or Item throws ArgumentOutOfRangeException.
         DataGridLinee.RowCount = 11
@@ -336,7 +333,7 @@ Partial Public Class FBattl
         DataGridLinee.DefaultCellStyle.Font = New Font("Calibri", 8)
         DataGridLinee.RowHeadersVisible = False
         DataGridLinee.ColumnHeadersVisible = False
-        DataGridDist.RowTemplate.Height = NRow
+        DataGridDist.RowTemplate.Height = AltezzaRiga
         DataGridDist.RowCount = 11
         DataGridDist.ColumnCount = 2
         DataGridDist.Columns(0).Width = 30
@@ -344,7 +341,7 @@ Partial Public Class FBattl
         DataGridDist.DefaultCellStyle.Font = New Font("Calibri", 8)
         DataGridDist.RowHeadersVisible = False
         DataGridDist.ColumnHeadersVisible = False
-        DataGridAbc.RowTemplate.Height = NRow
+        DataGridAbc.RowTemplate.Height = AltezzaRiga
         DataGridAbc.RowCount = 11
         DataGridAbc.ColumnCount = 2
         DataGridAbc.Columns(0).Width = 30
@@ -352,7 +349,7 @@ Partial Public Class FBattl
         DataGridAbc.DefaultCellStyle.Font = New Font("Calibri", 8)
         DataGridAbc.RowHeadersVisible = False
         DataGridAbc.ColumnHeadersVisible = False
-        DataGridFibon.RowTemplate.Height = NRow
+        DataGridFibon.RowTemplate.Height = AltezzaRiga
         DataGridFibon.RowCount = 11
         DataGridFibon.ColumnCount = 2
         DataGridFibon.Columns(0).Width = 30

@@ -23,7 +23,6 @@ Partial Public Class FBattl
     End Sub
 
     Public Sub Disegna_BordoFocus()
-        Dim BFB As New FBattl
         Dim Board As Graphics
         Dim Penna As Pen
         Dim F As Form
@@ -32,7 +31,7 @@ Partial Public Class FBattl
         ' shorter one throws.
         For Each F In FMdi.MdiChildren
             If F.Name.Substring(1, 5) = "Battl" Then
-                CType(F, FBattl).Refresh()
+                F.Refresh()
             End If
         Next
         Penna = New Pen(Color.Yellow, 3)
@@ -61,15 +60,15 @@ Partial Public Class FBattl
     End Sub
 
     Private Sub Carica_Dati_Battleplan_sul_Form()
-        Dim tm As Integer
-        Dim Ok As Integer
+        Dim Tempi As Integer
+        Dim ExtraDur As Integer
         Dim Prop As Double
         Dim Dur As Integer
-        Dim Tend As Integer
+        Dim Tf As Integer
         Dim Sottoc As Integer
-        Dim N_Col_Base As Integer
+        Dim Tend As Integer
         Dim Durata_pre As String
-        Dim Pos_Vuoto As Object
+        Dim Parti As Object
         Dim Y As Integer
         Dim X As Integer
         Dim Pivot_Y As String
@@ -120,18 +119,18 @@ Partial Public Class FBattl
                 Pivot_Y = ""
                 X = 0
                 Delta_Pointer = 0
-                Tend = DBattl(NSot, NBattl, 2)
+                Tf = DBattl(NSot, NBattl, 2)
                 If DatiBattlForm(NForm, 21) <> "" Then
                     ' Field 21 must hold two parts separated by a space; with only one part,
-                    ' Pos_Vuoto(1) throws.
-                    Pos_Vuoto = Split(DatiBattlForm(NForm, 21), " ")
-                    Pivot_X = Trim(Pos_Vuoto(0))
-                    Pivot_Y = Trim(Pos_Vuoto(1))
+                    ' Parti(1) throws.
+                    Parti = Split(DatiBattlForm(NForm, 21), " ")
+                    Pivot_X = Trim(Parti(0))
+                    Pivot_Y = Trim(Parti(1))
                     ' Scans history from the newest entry backwards over the stored count for this
-                    ' trend, stopping at the first match on both fields.
-                    For Y = QtMaxStor To QtMaxStor - QtaDatiStor(Tend) + 1 Step -1
-                        If Stor(NSot, Tend, Y, 1) = Pivot_X Then
-                            If Stor(NSot, Tend, Y, 2) = Pivot_Y Then
+                    ' timeframe, stopping at the first match on both fields.
+                    For Y = QtMaxStor To QtMaxStor - QtaDatiStor(Tf) + 1 Step -1
+                        If Stor(NSot, Tf, Y, 1) = Pivot_X Then
+                            If Stor(NSot, Tf, Y, 2) = Pivot_Y Then
                                 X = Y
                                 GoTo 20
                             End If
@@ -181,35 +180,29 @@ Partial Public Class FBattl
 
         End If
 
-        tm = DatiBattlForm(NForm, 3)
+        Tempi = DatiBattlForm(NForm, 3)
         Sottoc = DatiBattlForm(NForm, 4)
-        N_Col_Base = DatiBattlForm(NForm, 5)
+        Tend = DatiBattlForm(NForm, 5)
         Dur = DatiBattlForm(NForm, 6)
         Prop = DatiBattlForm(NForm, 7)
-        Ok = DatiBattlForm(NForm, 13)
+        ExtraDur = DatiBattlForm(NForm, 13)
         ' Arguments come from the stored fields, not the controls, so a field 13 that the slider
         ' rejected is still passed unchanged.
-        Crea_Matrice_Battleplan(NForm, tm, Sottoc, N_Col_Base, Dur, Ok, Prop)
+        Crea_Matrice_Battleplan(NForm, Tempi, Sottoc, Tend, Dur, ExtraDur, Prop)
 
         BloccoEsecFormBattl = False
     End Sub
 
     Private Sub Disegna_Tutti_i_Bordi_Oggetti()
-        Dim R As Integer
-        Dim G As Integer
-        Dim B As Integer
-        Dim LL0 As Integer
+        Dim ColoreBordo As Integer
         Dim Top As Integer
         Dim Left As Integer
         Dim Height As Integer
         Dim Width As Integer
 
-        R = Col(4).R
-        G = Col(4).G
-        B = Col(4).B
         ' RGB packs the colour as R + G*256 + B*65536, the form ColorTranslator.FromOle reads back
         ' in Disegna_Contorni.
-        LL0 = RGB(R, G, B)
+        ColoreBordo = RGB(Col(4).R, Col(4).G, Col(4).B)
 
         Top = CmbSotBtn.Top
         Left = CmbSotLabel.Left
@@ -217,55 +210,55 @@ Partial Public Class FBattl
         ' Spans from the label's left edge to the button's right edge. For example, label Left 10
         ' and button Left 100, Width 20 give 100 + 20 - 10 + 1 = 111.
         Width = CmbSotBtn.Left + CmbSotBtn.Width - CmbSotLabel.Left + 1
-        Disegna_Contorni(Top, Left, Height, Width, LL0)
+        Disegna_Contorni(Top, Left, Height, Width, ColoreBordo)
 
         Top = CmbTracyBtn.Top
         Left = CmbTracyLabel.Left
         Height = CmbTracyBtn.Height
         Width = CmbTracyBtn.Left + CmbTracyBtn.Width - CmbTracyLabel.Left + 1
-        Disegna_Contorni(Top, Left, Height, Width, LL0)
+        Disegna_Contorni(Top, Left, Height, Width, ColoreBordo)
 
         Top = CmbTempiBtn.Top
         Left = CmbTempiLabel.Left
         Height = CmbTempiBtn.Height
         Width = CmbTempiBtn.Left + CmbTempiBtn.Width - CmbTempiLabel.Left + 1
-        Disegna_Contorni(Top, Left, Height, Width, LL0)
+        Disegna_Contorni(Top, Left, Height, Width, ColoreBordo)
 
         Top = CmbSottocicliBtn.Top
         Left = CmbSottocicliLabel.Left
         Height = CmbSottocicliBtn.Height
         Width = CmbSottocicliBtn.Left + CmbSottocicliBtn.Width - CmbSottocicliLabel.Left + 1
-        Disegna_Contorni(Top, Left, Height, Width, LL0)
+        Disegna_Contorni(Top, Left, Height, Width, ColoreBordo)
 
         Top = CmbInd1Btn.Top
         Left = CmbInd1Label.Left
         Height = CmbInd1Btn.Height
         Width = CmbInd1Btn.Left + CmbInd1Btn.Width - CmbInd1Label.Left + 1
-        Disegna_Contorni(Top, Left, Height, Width, LL0)
+        Disegna_Contorni(Top, Left, Height, Width, ColoreBordo)
 
         Top = CmbInd2Btn.Top
         Left = CmbInd2Label.Left
         Height = CmbInd2Btn.Height
         Width = CmbInd2Btn.Left + CmbInd2Btn.Width - CmbInd2Label.Left + 1
-        Disegna_Contorni(Top, Left, Height, Width, LL0)
+        Disegna_Contorni(Top, Left, Height, Width, ColoreBordo)
 
         Top = BtnTendM.Top
         Left = BtnTendM.Left
         Height = BtnTendM.Height
         Width = BtnTendP.Left + BtnTendP.Width - BtnTendM.Left + 1
-        Disegna_Contorni(Top, Left, Height, Width, LL0)
+        Disegna_Contorni(Top, Left, Height, Width, ColoreBordo)
 
         Top = BtnDurM2.Top
         Left = BtnDurM2.Left
         Height = BtnDurM2.Height
         Width = BtnDurP2.Left + BtnDurP2.Width - BtnDurM2.Left + 1
-        Disegna_Contorni(Top, Left, Height, Width, LL0)
+        Disegna_Contorni(Top, Left, Height, Width, ColoreBordo)
 
         Top = BtnPropM.Top
         Left = BtnPropM.Left
         Height = BtnPropM.Height
         Width = BtnPropP.Left + BtnPropP.Width - BtnPropM.Left + 1
-        Disegna_Contorni(Top, Left, Height, Width, LL0)
+        Disegna_Contorni(Top, Left, Height, Width, ColoreBordo)
 
     End Sub
 
@@ -280,9 +273,6 @@ Partial Public Class FBattl
             ' With the +1 added by the caller, the frame sits one pixel outside the controls on
             ' all four sides: the right line falls at the button's Left + Width and the bottom
             ' line at Top + Height.
-            .DrawRectangle(Penna, CLeft - 1, CTop - 1, CWidth, CHeight + 1)
-        End With
-        With Board
             .DrawRectangle(Penna, CLeft - 1, CTop - 1, CWidth, CHeight + 1)
         End With
         Penna.Dispose() : Board.Dispose()

@@ -2,25 +2,23 @@ Partial Public Class FBattl
     Inherits System.Windows.Forms.Form
 
     Private Const MOUSEEVENTF_MIDDLEDOWN = &H20
-    Private BloccoCbmChkList As Boolean     'gestisce il problema della combolist che si ri-apre dopo click
+    Private BloccoCmbChkList As Boolean     'gestisce il problema della combolist che si ri-apre dopo click
 
     ''' <summary>
     ''' Toggles the drop-down: a call while the panel is hidden shows and places it, and the next
     ''' call hides it.
     ''' </summary>
     Private Sub CmbSottocicli_Abilita_Disabilita_Tendina()
-        Dim Colore As Integer
         If Not CmbSottocicliPanel.Visible Then
-            Colore = RGB(Col(4).R, Col(4).G, Col(4).B)
             CmbSottocicliPanel.Visible = True
             CmbSottocicliPanel.BringToFront()    'Forza l'oggetto a stare in primo piano
             ' The panel opens just below the label, overlapping by 1 pixel, and starts 1 pixel
             ' left of the label.
-            CmbSottocicliPanel.Top = CmbSottocicliLabel.Top + CmbSottocicliBtn.Height + 0 - 1
+            CmbSottocicliPanel.Top = CmbSottocicliLabel.Top + CmbSottocicliBtn.Height - 1
             CmbSottocicliPanel.Left = CmbSottocicliLabel.Left - 1
             ' Height fits every item without scrolling, plus 1 pixel top and bottom. For example,
             ' 10 items of 16 px give a list of 160 and a panel of 162.
-            CmbSottocicliPanel.Height = ((CmbSottocicliListBox.Items.Count + 0) * CmbSottocicliListBox.ItemHeight) + 2
+            CmbSottocicliPanel.Height = (CmbSottocicliListBox.Items.Count * CmbSottocicliListBox.ItemHeight) + 2
             ' Width runs from the panel's left edge to 1 pixel past the button's right edge, so
             ' the panel spans both label and button.
             CmbSottocicliPanel.Width = CmbSottocicliBtn.Left - CmbSottocicliPanel.Left + CmbSottocicliBtn.Width + 1
@@ -30,19 +28,18 @@ Partial Public Class FBattl
             ' panel size.
             CmbSottocicliListBox.Top = 1
             CmbSottocicliListBox.Left = 1
-            CmbSottocicliListBox.Height = (CmbSottocicliListBox.Items.Count + 0) * CmbSottocicliListBox.ItemHeight
+            CmbSottocicliListBox.Height = CmbSottocicliListBox.Items.Count * CmbSottocicliListBox.ItemHeight
             CmbSottocicliListBox.Width = CmbSottocicliPanel.Width - 2
             CmbSottocicliListBox.BorderStyle = BorderStyle.None
 
-            Dim BiancoSpessore As Integer = 1
+            Dim Spessore As Integer = 1
             Dim Objscreen As Graphics
             ' The rectangle is drawn once on the panel surface, not from a Paint handler, so a
             ' repaint of the panel does not redraw it.
             Objscreen = CmbSottocicliPanel.CreateGraphics
-            Dim TemplateBianco As New Pen(ColorTranslator.FromOle(&HFF), BiancoSpessore)
-            Objscreen.DrawRectangle(TemplateBianco, 0, 0, CmbSottocicliPanel.Width - 1, CmbSottocicliPanel.Height - 1)
-            Objscreen.DrawRectangle(TemplateBianco, 0, 0, CmbSottocicliPanel.Width - 1, CmbSottocicliPanel.Height - 1)
-            Objscreen.Dispose() : TemplateBianco.Dispose()
+            Dim PennaBordo As New Pen(ColorTranslator.FromOle(&HFF), Spessore)
+            Objscreen.DrawRectangle(PennaBordo, 0, 0, CmbSottocicliPanel.Width - 1, CmbSottocicliPanel.Height - 1)
+            Objscreen.Dispose() : PennaBordo.Dispose()
         Else
             CmbSottocicliPanel.Visible = False
         End If
@@ -75,13 +72,13 @@ Partial Public Class FBattl
     Private Sub CmbInd1CheckList_Click(sender As Object, e As EventArgs) Handles CmbInd1CheckList.Click
         ' SelectedIndex must point at an item here. A click that leaves no selection gives -1,
         ' which GetItemCheckState does not accept.
-        Dim StatoById As CheckState = CmbInd1CheckList.GetItemCheckState(CmbInd1CheckList.SelectedIndex)
+        Dim Stato As CheckState = CmbInd1CheckList.GetItemCheckState(CmbInd1CheckList.SelectedIndex)
         Dim Ind As Integer
-        Dim Tmp, Prova As String
+        Dim Voce As String
 
         ' The check state is flipped by hand, so each click on an item toggles it once. The cases
         ' below read back this new state.
-        If StatoById = CheckState.Checked Then
+        If Stato = CheckState.Checked Then
             CmbInd1CheckList.SetItemCheckState(CmbInd1CheckList.SelectedIndex, CheckState.Unchecked)
         Else
             CmbInd1CheckList.SetItemCheckState(CmbInd1CheckList.SelectedIndex, CheckState.Checked)
@@ -90,19 +87,18 @@ Partial Public Class FBattl
         ' False). When it exits, the check mark has already been flipped above. No indicator flag
         ' is saved or recalculated, and the chart is not redrawn.
         If BloccoEsecFormBattl And BloccoAvvio = False Then Exit Sub
-        Tmp = CmbInd1CheckList.SelectedItem
+        Voce = CmbInd1CheckList.SelectedItem
         ' The item text is taken first, because clearing the selection makes SelectedItem return
         ' Nothing. Clearing it also leaves no item highlighted for the next click.
         CmbInd1CheckList.SelectedIndex = -1
-        Prova = Tmp
-        Select Case Prova
+        Select Case Voce
             Case "Volumi"
                 Ind = 5
                 ' The index passed to GetItemCheckState must equal this item's position in the
                 ' list. Each Case string must match the item text exactly. Reordering or renaming
                 ' items breaks that pairing without any error.
-                StatoById = CmbInd1CheckList.GetItemCheckState(0)
-                If StatoById = CheckState.Checked Then
+                Stato = CmbInd1CheckList.GetItemCheckState(0)
+                If Stato = CheckState.Checked Then
                     Indicatore(Ind, NForm, 0, 0) = True
                     Salva_Dati_Indicatori(Ind, NForm)
                     ' The enabled flag is saved before the calculation runs, so it is already
@@ -117,8 +113,8 @@ Partial Public Class FBattl
                 End If
             Case "Media St.1 (1/2)"
                 Ind = 10
-                StatoById = CmbInd1CheckList.GetItemCheckState(1)
-                If StatoById = CheckState.Checked Then
+                Stato = CmbInd1CheckList.GetItemCheckState(1)
+                If Stato = CheckState.Checked Then
                     Indicatore(Ind, NForm, 0, 0) = True
                     Salva_Dati_Indicatori(Ind, NForm)
                     Calcola_Indicatori(Ind, NForm, NSot, NBattl)
@@ -129,8 +125,8 @@ Partial Public Class FBattl
                 End If
             Case "Media St.2 (1/4)"
                 Ind = 11
-                StatoById = CmbInd1CheckList.GetItemCheckState(2)
-                If StatoById = CheckState.Checked Then
+                Stato = CmbInd1CheckList.GetItemCheckState(2)
+                If Stato = CheckState.Checked Then
                     Indicatore(Ind, NForm, 0, 0) = True
                     Salva_Dati_Indicatori(Ind, NForm)
                     Calcola_Indicatori(Ind, NForm, NSot, NBattl)
@@ -141,8 +137,8 @@ Partial Public Class FBattl
                 End If
             Case "Media St.3 (1/8)"
                 Ind = 12
-                StatoById = CmbInd1CheckList.GetItemCheckState(3)
-                If StatoById = CheckState.Checked Then
+                Stato = CmbInd1CheckList.GetItemCheckState(3)
+                If Stato = CheckState.Checked Then
                     Indicatore(Ind, NForm, 0, 0) = True
                     Salva_Dati_Indicatori(Ind, NForm)
                     Calcola_Indicatori(Ind, NForm, NSot, NBattl)
@@ -153,8 +149,8 @@ Partial Public Class FBattl
                 End If
             Case "Media St.4 (1/16)"
                 Ind = 13
-                StatoById = CmbInd1CheckList.GetItemCheckState(4)
-                If StatoById = CheckState.Checked Then
+                Stato = CmbInd1CheckList.GetItemCheckState(4)
+                If Stato = CheckState.Checked Then
                     Indicatore(Ind, NForm, 0, 0) = True
                     Salva_Dati_Indicatori(Ind, NForm)
                     Calcola_Indicatori(Ind, NForm, NSot, NBattl)
@@ -165,8 +161,8 @@ Partial Public Class FBattl
                 End If
             Case "Vel.Cicl.1 (1/2)"
                 Ind = 20
-                StatoById = CmbInd1CheckList.GetItemCheckState(5)
-                If StatoById = CheckState.Checked Then
+                Stato = CmbInd1CheckList.GetItemCheckState(5)
+                If Stato = CheckState.Checked Then
                     Indicatore(Ind, NForm, 0, 0) = True
                     Salva_Dati_Indicatori(Ind, NForm)
                     Calcola_Indicatori(Ind, NForm, NSot, NBattl)
@@ -177,8 +173,8 @@ Partial Public Class FBattl
                 End If
             Case "Vel.Cicl.2 (1/4)"
                 Ind = 21
-                StatoById = CmbInd1CheckList.GetItemCheckState(6)
-                If StatoById = CheckState.Checked Then
+                Stato = CmbInd1CheckList.GetItemCheckState(6)
+                If Stato = CheckState.Checked Then
                     Indicatore(Ind, NForm, 0, 0) = True
                     Salva_Dati_Indicatori(Ind, NForm)
                     Calcola_Indicatori(Ind, NForm, NSot, NBattl)
@@ -189,8 +185,8 @@ Partial Public Class FBattl
                 End If
             Case "Vel.Cicl.3 (1/8)"
                 Ind = 22
-                StatoById = CmbInd1CheckList.GetItemCheckState(7)
-                If StatoById = CheckState.Checked Then
+                Stato = CmbInd1CheckList.GetItemCheckState(7)
+                If Stato = CheckState.Checked Then
                     Indicatore(Ind, NForm, 0, 0) = True
                     Salva_Dati_Indicatori(Ind, NForm)
                     Calcola_Indicatori(Ind, NForm, NSot, NBattl)
@@ -201,8 +197,8 @@ Partial Public Class FBattl
                 End If
             Case "Iperc./Iperv."
                 Ind = 26
-                StatoById = CmbInd1CheckList.GetItemCheckState(8)
-                If StatoById = CheckState.Checked Then
+                Stato = CmbInd1CheckList.GetItemCheckState(8)
+                If Stato = CheckState.Checked Then
                     Indicatore(Ind, NForm, 0, 0) = True
                     Salva_Dati_Indicatori(Ind, NForm)
                     Calcola_Indicatori(Ind, NForm, NSot, NBattl)
@@ -213,8 +209,8 @@ Partial Public Class FBattl
                 End If
             Case "Bande Oscillaz."
                 Ind = 28
-                StatoById = CmbInd1CheckList.GetItemCheckState(9)
-                If StatoById = CheckState.Checked Then
+                Stato = CmbInd1CheckList.GetItemCheckState(9)
+                If Stato = CheckState.Checked Then
                     Indicatore(Ind, NForm, 0, 0) = True
                     Salva_Dati_Indicatori(Ind, NForm)
                     Calcola_Indicatori(Ind, NForm, NSot, NBattl)
@@ -228,7 +224,7 @@ Partial Public Class FBattl
             Case Else
 
         End Select
-        BloccoCbmChkList = False
+        BloccoCmbChkList = False
         Ctrl_Dati_e_Carica_Grafico(0, 0)
     End Sub
 
@@ -245,41 +241,38 @@ Partial Public Class FBattl
     ''' first indicator list.
     ''' </summary>
     Private Sub CmbInd1_Abilita_Disabilita_Tendina()
-        Dim Colore As Integer
         If Not CmbInd1Panel.Visible Then
-            Colore = RGB(Col(4).R, Col(4).G, Col(4).B)
             CmbInd1Panel.Visible = True
             CmbInd1Panel.BringToFront()    'Forza l'oggetto a stare in primo piano
-            CmbInd1Panel.Top = CmbInd1Label.Top + CmbInd1Btn.Height + 0 - 1
+            CmbInd1Panel.Top = CmbInd1Label.Top + CmbInd1Btn.Height - 1
             CmbInd1Panel.Left = CmbInd1Label.Left - 1
-            CmbInd1Panel.Height = ((CmbInd1CheckList.Items.Count + 0) * CmbInd1CheckList.ItemHeight) + 2
+            CmbInd1Panel.Height = (CmbInd1CheckList.Items.Count * CmbInd1CheckList.ItemHeight) + 2
             CmbInd1Panel.Width = CmbInd1Btn.Left - CmbInd1Panel.Left + CmbInd1Btn.Width + 1
             CmbInd1Panel.BorderStyle = BorderStyle.None
 
             CmbInd1CheckList.Top = 1
             CmbInd1CheckList.Left = 1
-            CmbInd1CheckList.Height = (CmbInd1CheckList.Items.Count + 0) * CmbInd1CheckList.ItemHeight
+            CmbInd1CheckList.Height = CmbInd1CheckList.Items.Count * CmbInd1CheckList.ItemHeight
             CmbInd1CheckList.Width = CmbInd1Panel.Width - 2
             CmbInd1CheckList.BorderStyle = BorderStyle.None
 
-            Dim BiancoSpessore As Integer = 1
+            Dim Spessore As Integer = 1
             Dim Objscreen As Graphics
             Objscreen = CmbInd1Panel.CreateGraphics
-            Dim TemplateBianco As New Pen(ColorTranslator.FromOle(&HFF), BiancoSpessore)
-            Objscreen.DrawRectangle(TemplateBianco, 0, 0, CmbInd1Panel.Width - 1, CmbInd1Panel.Height - 1)
-            Objscreen.DrawRectangle(TemplateBianco, 0, 0, CmbInd1Panel.Width - 1, CmbInd1Panel.Height - 1)
-            Objscreen.Dispose() : TemplateBianco.Dispose()
+            Dim PennaBordo As New Pen(ColorTranslator.FromOle(&HFF), Spessore)
+            Objscreen.DrawRectangle(PennaBordo, 0, 0, CmbInd1Panel.Width - 1, CmbInd1Panel.Height - 1)
+            Objscreen.Dispose() : PennaBordo.Dispose()
         Else
             CmbInd1Panel.Visible = False
         End If
     End Sub
 
     Private Sub CmbInd2CheckList_Click(sender As Object, e As EventArgs) Handles CmbInd2CheckList.Click
-        Dim StatoById As CheckState = CmbInd2CheckList.GetItemCheckState(CmbInd2CheckList.SelectedIndex)
+        Dim Stato As CheckState = CmbInd2CheckList.GetItemCheckState(CmbInd2CheckList.SelectedIndex)
         Dim Ind As Integer
-        Dim Tmp, Prova As String
+        Dim Voce As String
 
-        If StatoById = CheckState.Checked Then
+        If Stato = CheckState.Checked Then
             CmbInd2CheckList.SetItemCheckState(CmbInd2CheckList.SelectedIndex, CheckState.Unchecked)
         Else
             CmbInd2CheckList.SetItemCheckState(CmbInd2CheckList.SelectedIndex, CheckState.Checked)
@@ -288,16 +281,15 @@ Partial Public Class FBattl
         ' Same guard as in the first list: the check mark changes, but nothing is saved or
         ' recalculated.
         If BloccoEsecFormBattl And BloccoAvvio = False Then Exit Sub
-        Tmp = CmbInd2CheckList.SelectedItem
+        Voce = CmbInd2CheckList.SelectedItem
         CmbInd2CheckList.SelectedIndex = -1
-        Prova = Tmp
-        Select Case Prova
+        Select Case Voce
             Case "Media Cen.1 (1/2)"
                 Ind = 30
                 ' Indices 0 to 8 must follow the item order of CmbInd2CheckList, as in the first
                 ' list.
-                StatoById = CmbInd2CheckList.GetItemCheckState(0)
-                If StatoById = CheckState.Checked Then
+                Stato = CmbInd2CheckList.GetItemCheckState(0)
+                If Stato = CheckState.Checked Then
                     Indicatore(Ind, NForm, 0, 0) = True
                     Salva_Dati_Indicatori(Ind, NForm)
                     Calcola_Indicatori(Ind, NForm, NSot, NBattl)
@@ -308,8 +300,8 @@ Partial Public Class FBattl
                 End If
             Case "Media Cen.2 (1/4)"
                 Ind = 31
-                StatoById = CmbInd2CheckList.GetItemCheckState(1)
-                If StatoById = CheckState.Checked Then
+                Stato = CmbInd2CheckList.GetItemCheckState(1)
+                If Stato = CheckState.Checked Then
                     Indicatore(Ind, NForm, 0, 0) = True
                     Salva_Dati_Indicatori(Ind, NForm)
                     Calcola_Indicatori(Ind, NForm, NSot, NBattl)
@@ -320,8 +312,8 @@ Partial Public Class FBattl
                 End If
             Case "Media Cen.3 (1/8)"
                 Ind = 32
-                StatoById = CmbInd2CheckList.GetItemCheckState(2)
-                If StatoById = CheckState.Checked Then
+                Stato = CmbInd2CheckList.GetItemCheckState(2)
+                If Stato = CheckState.Checked Then
                     Indicatore(Ind, NForm, 0, 0) = True
                     Salva_Dati_Indicatori(Ind, NForm)
                     Calcola_Indicatori(Ind, NForm, NSot, NBattl)
@@ -332,8 +324,8 @@ Partial Public Class FBattl
                 End If
             Case "Media Cen.4 (1/16)"
                 Ind = 33
-                StatoById = CmbInd2CheckList.GetItemCheckState(3)
-                If StatoById = CheckState.Checked Then
+                Stato = CmbInd2CheckList.GetItemCheckState(3)
+                If Stato = CheckState.Checked Then
                     Indicatore(Ind, NForm, 0, 0) = True
                     Salva_Dati_Indicatori(Ind, NForm)
                     Calcola_Indicatori(Ind, NForm, NSot, NBattl)
@@ -344,8 +336,8 @@ Partial Public Class FBattl
                 End If
             Case "Velocità Centr.1"
                 Ind = 36
-                StatoById = CmbInd2CheckList.GetItemCheckState(4)
-                If StatoById = CheckState.Checked Then
+                Stato = CmbInd2CheckList.GetItemCheckState(4)
+                If Stato = CheckState.Checked Then
                     Indicatore(Ind, NForm, 0, 0) = True
                     Salva_Dati_Indicatori(Ind, NForm)
                     Calcola_Indicatori(Ind, NForm, NSot, NBattl)
@@ -356,8 +348,8 @@ Partial Public Class FBattl
                 End If
             Case "Oscill. Centr.1"
                 Ind = 40
-                StatoById = CmbInd2CheckList.GetItemCheckState(5)
-                If StatoById = CheckState.Checked Then
+                Stato = CmbInd2CheckList.GetItemCheckState(5)
+                If Stato = CheckState.Checked Then
                     Indicatore(Ind, NForm, 0, 0) = True
                     Salva_Dati_Indicatori(Ind, NForm)
                     Calcola_Indicatori(Ind, NForm, NSot, NBattl)
@@ -368,8 +360,8 @@ Partial Public Class FBattl
                 End If
             Case "Oscill. Centr.2"
                 Ind = 41
-                StatoById = CmbInd2CheckList.GetItemCheckState(6)
-                If StatoById = CheckState.Checked Then
+                Stato = CmbInd2CheckList.GetItemCheckState(6)
+                If Stato = CheckState.Checked Then
                     Indicatore(Ind, NForm, 0, 0) = True
                     Salva_Dati_Indicatori(Ind, NForm)
                     Calcola_Indicatori(Ind, NForm, NSot, NBattl)
@@ -380,8 +372,8 @@ Partial Public Class FBattl
                 End If
             Case "Oscill. Centr.3"
                 Ind = 42
-                StatoById = CmbInd2CheckList.GetItemCheckState(7)
-                If StatoById = CheckState.Checked Then
+                Stato = CmbInd2CheckList.GetItemCheckState(7)
+                If Stato = CheckState.Checked Then
                     Indicatore(Ind, NForm, 0, 0) = True
                     Salva_Dati_Indicatori(Ind, NForm)
                     Calcola_Indicatori(Ind, NForm, NSot, NBattl)
@@ -392,8 +384,8 @@ Partial Public Class FBattl
                 End If
             Case "Indicatore Centr."
                 Ind = 46
-                StatoById = CmbInd2CheckList.GetItemCheckState(8)
-                If StatoById = CheckState.Checked Then
+                Stato = CmbInd2CheckList.GetItemCheckState(8)
+                If Stato = CheckState.Checked Then
                     Indicatore(Ind, NForm, 0, 0) = True
                     Salva_Dati_Indicatori(Ind, NForm)
                     Calcola_Indicatori(Ind, NForm, NSot, NBattl)
@@ -418,30 +410,27 @@ Partial Public Class FBattl
     ''' second indicator list.
     ''' </summary>
     Private Sub CmbInd2_Abilita_Disabilita_Tendina()
-        Dim Colore As Integer
         If Not CmbInd2Panel.Visible Then
-            Colore = RGB(Col(4).R, Col(4).G, Col(4).B)
             CmbInd2Panel.Visible = True
             CmbInd2Panel.BringToFront()    'Forza l'oggetto a stare in primo piano
-            CmbInd2Panel.Top = CmbInd2Label.Top + CmbInd2Btn.Height + 0 - 1
+            CmbInd2Panel.Top = CmbInd2Label.Top + CmbInd2Btn.Height - 1
             CmbInd2Panel.Left = CmbInd2Label.Left - 1
-            CmbInd2Panel.Height = ((CmbInd2CheckList.Items.Count + 0) * CmbInd2CheckList.ItemHeight) + 2
+            CmbInd2Panel.Height = (CmbInd2CheckList.Items.Count * CmbInd2CheckList.ItemHeight) + 2
             CmbInd2Panel.Width = CmbInd2Btn.Left - CmbInd2Panel.Left + CmbInd2Btn.Width + 1
             CmbInd2Panel.BorderStyle = BorderStyle.None
 
             CmbInd2CheckList.Top = 1
             CmbInd2CheckList.Left = 1
-            CmbInd2CheckList.Height = (CmbInd2CheckList.Items.Count + 0) * CmbInd2CheckList.ItemHeight
+            CmbInd2CheckList.Height = CmbInd2CheckList.Items.Count * CmbInd2CheckList.ItemHeight
             CmbInd2CheckList.Width = CmbInd2Panel.Width - 2
             CmbInd2CheckList.BorderStyle = BorderStyle.None
 
-            Dim BiancoSpessore As Integer = 1
+            Dim Spessore As Integer = 1
             Dim Objscreen As Graphics
             Objscreen = CmbInd2Panel.CreateGraphics
-            Dim TemplateBianco As New Pen(ColorTranslator.FromOle(&HFF), BiancoSpessore)
-            Objscreen.DrawRectangle(TemplateBianco, 0, 0, CmbInd2Panel.Width - 1, CmbInd2Panel.Height - 1)
-            Objscreen.DrawRectangle(TemplateBianco, 0, 0, CmbInd2Panel.Width - 1, CmbInd2Panel.Height - 1)
-            Objscreen.Dispose() : TemplateBianco.Dispose()
+            Dim PennaBordo As New Pen(ColorTranslator.FromOle(&HFF), Spessore)
+            Objscreen.DrawRectangle(PennaBordo, 0, 0, CmbInd2Panel.Width - 1, CmbInd2Panel.Height - 1)
+            Objscreen.Dispose() : PennaBordo.Dispose()
         Else
             CmbInd2Panel.Visible = False
         End If
