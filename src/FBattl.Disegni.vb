@@ -60,7 +60,7 @@ Partial Public Class FBattl
         If Val(DatiBattlForm(NForm, 7) & "") < 1 Then DatiBattlForm(NForm, 7) = 1.41
         If Val(DatiBattlForm(NForm, 8) & "") = 0 Then DatiBattlForm(NForm, 8) = CRgb(19 + NSot)
         Avvia_Form_Battl(1)
-        FMdi.Carica_Nomi_Sottostenti_Sui_TsBtn()
+        FMdi.Carica_Nomi_Sottostanti_Sui_TsBtn()
     End Sub
 
     ''' <summary>Tempi or subcycles chosen: the label takes the item and the matrix is rebuilt.</summary>
@@ -446,7 +446,7 @@ Partial Public Class FBattl
             Memorizza_Disegno("LDAF".IndexOf(Campi(0)) + 1, Campi.Skip(1).ToArray())
         Next
         Avvia_Form_Battl(1)
-        FMdi.Carica_Nomi_Sottostenti_Sui_TsBtn()
+        FMdi.Carica_Nomi_Sottostanti_Sui_TsBtn()
     End Sub
 #End Region
 

@@ -139,11 +139,11 @@ Public Class FLogin
 #End Region
 
 
-#Region "CheckeBox"
+#Region "CheckBox"
     ''' <summary>
     ''' Toggling the box saves the current choice, then reloads the user id.
     ''' </summary>
-    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChkRicordaUserId.CheckedChanged
+    Private Sub ChkRicordaUserId_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChkRicordaUserId.CheckedChanged
         Salva_User_Id()
 
         Carica_User_Id()

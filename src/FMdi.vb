@@ -4,10 +4,10 @@ Public Class FMdi
     Public Shared Function SendMessage(ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
     End Function
 
-    Private Shared Sub ChangeProgBarColor(ByVal ProgressBar_Name As ProgressBar, ByVal ProgressBar_Color As ProgressBarColor)
+    Private Shared Sub ChangeProgBarColor(ByVal Barra As ProgressBar, ByVal Colore As ProgressBarColor)
         ' &H410 is PBM_SETSTATE, which is WM_USER + 16. wParam carries the state from
         ' ProgressBarColor. The colour only shows when visual styles are enabled.
-        SendMessage(ProgressBar_Name.Handle, &H410, CType(ProgressBar_Color, Integer), 0)
+        SendMessage(Barra.Handle, &H410, Colore, 0)
     End Sub
 
 
@@ -110,7 +110,7 @@ Public Class FMdi
         TSBtn23.Width = 90
         TSBtn24.Width = 90
 
-        Carica_TSCombo_Sottosanti()
+        Carica_TSCombo_Sottostanti()
 
     End Sub
 
@@ -163,7 +163,7 @@ Public Class FMdi
         End Try
     End Sub
 
-    Public Sub Carica_Nomi_Sottostenti_Sui_TsBtn()
+    Public Sub Carica_Nomi_Sottostanti_Sui_TsBtn()
 
         Dim i As Integer
         ' Only plans 1..24 have a button. A higher QtFormBattl finds no Case, and those plans are
@@ -419,7 +419,7 @@ Public Class FMdi
 
     End Sub
 
-    Private Sub Carica_TSCombo_Sottosanti()
+    Private Sub Carica_TSCombo_Sottostanti()
 
         ' Item 0 is "Vis. Tutti" and item i is NomeSot(i) for 1..QtSot. SelectedIndex therefore
         ' equals the underlying number, and 0 means all.
@@ -459,7 +459,7 @@ Public Class FMdi
                         If InStr(textform, textcb) = 0 Then
                             ' MdiChildren returns a new array on each call, so closing forms
                             ' inside this loop does not change the sequence being walked.
-                            CType(form, FBattl).Close()
+                            form.Close()
                         End If
                     End If
                 Next
@@ -674,9 +674,9 @@ Public Class FMdi
                 Dim textform As String = form.Text
                 ' The trailing space keeps plan 1 from matching the titles of plans 10 to 19.
                 ' "Battl. 1 " is not found in "  Battl. 12 ".
-                Dim Index120 As String = "Battl. " & Index & " "
-                If InStr(textform, Index120) <> 0 Then
-                    CType(form, FBattl).Focus()
+                Dim TitoloBattl As String = "Battl. " & Index & " "
+                If InStr(textform, TitoloBattl) <> 0 Then
+                    form.Focus()
                     Exit For
                 End If
             End If
@@ -686,8 +686,8 @@ Public Class FMdi
 
         For Each form In Me.MdiChildren
             If form.Name.Substring(1, 5) = "Battl" Then
-                Dim Index120 As String = "Battl. " & Index & " "
-                If InStr(form.Text, Index120) <> 0 Then
+                Dim TitoloBattl As String = "Battl. " & Index & " "
+                If InStr(form.Text, TitoloBattl) <> 0 Then
 
                     ' Me.Width Larghezza la tollerabile è pari alla MidiForm menu 12
                     ' Me.Left Margind del form midi da zero
@@ -695,12 +695,12 @@ Public Class FMdi
                     ' Me.Top Altezza Ordinata
 
 
-                    Dim SpDx As Double = 0
+                    Dim LimSx As Double = 0
                     ' Horizontal limits are 0 on the left and the main window width less 12 on the
                     ' right; the vertical limits are 0 and Me.Height. When this plan lies partly
                     ' outside them, every plan window is moved by the same offsets, so their
                     ' layout relative to each other stays the same.
-                    Dim SpSx As Double = Me.Width - 12
+                    Dim LimDx As Double = Me.Width - 12
 
                     Dim AIs As Double = form.Left
                     Dim ADs As Double = form.Left + form.Width
@@ -739,7 +739,7 @@ Public Class FMdi
                     ' inside, the leftmost plan lands at 0. Otherwise this plan is centred. For
                     ' example, with a limit of 1200, Left -300 and width 400, SpXL is 300 + 600 -
                     ' 200 = 700, giving a new Left of 400.
-                    If AIs < SpDx Then      ' se parte dei form a sinistra esce oltre il limite di schermata allora
+                    If AIs < LimSx Then      ' se parte dei form a sinistra esce oltre il limite di schermata allora
 
                         Dim SpXO As Double = AIs
                         Dim FInX As Form
@@ -751,17 +751,17 @@ Public Class FMdi
 
                         If SpXO < AIs Then      ' se ci sono nuovi form piu aa sinistra dell'attuale allora
                             'se con il nuovo margine non esce ...
-                            If ADs + (-SpXO + SpDx) < SpSx Then
+                            If ADs + (-SpXO + LimSx) < LimDx Then
                                 SpXL = -SpXO
                             Else
                                 ' riallinea a sinistra l'attuale 
-                                SpXL = -AIs + Int((SpSx - SpDx) / 2) - Int((form.Width) / 2)
+                                SpXL = -AIs + Int((LimDx - LimSx) / 2) - Int((form.Width) / 2)
 
                             End If
                         Else
                             SpXL = -SpXO
                         End If  'If SpXO < AIs Then      ' se ci sono nuovi form piu a sinistra dell'attuale allora
-                    End If  'If AIs < SpDx Then      ' se parte dei form a sinistra esce oltre il limite di schermata allora
+                    End If  'If AIs < LimSx Then      ' se parte dei form a sinistra esce oltre il limite di schermata allora
 
 
                     ' Right overflow. SpXO becomes the right edge of the rightmost plan, and SpXL
@@ -769,7 +769,7 @@ Public Class FMdi
                     ' inside the limit. When the left edge would cross 0, this plan is centred
                     ' instead. For example, with a limit of 1200, Left 1000 and width 400, SpXL is
                     ' 200 + 1000 - 600 = 600, giving a new Left of 400.
-                    If ADs > SpSx Then      ' se parte dei form a destra esce oltre il limite di schermata allora
+                    If ADs > LimDx Then      ' se parte dei form a destra esce oltre il limite di schermata allora
 
                         Dim SpXO As Double = ADs
                         Dim FInX As Form
@@ -781,26 +781,26 @@ Public Class FMdi
 
                         If SpXO > ADs Then      ' se ci sono nuovi form piu a destra dell'attuale allora
                             'se con il nuovo margine non esce ...
-                            If AIs - (SpXO - SpSx) > SpDx Then
-                                SpXL = SpXO - SpSx + 30
+                            If AIs - (SpXO - LimDx) > LimSx Then
+                                SpXL = SpXO - LimDx + 30
                             Else
                                 'riallinea tutto a sinistra
-                                SpXL = Int((ADs - AIs) / 2) + AIs - Int((SpSx - SpDx) / 2)
+                                SpXL = Int((ADs - AIs) / 2) + AIs - Int((LimDx - LimSx) / 2)
                             End If
                         Else
-                            SpXL = SpXO - SpSx + 30
+                            SpXL = SpXO - LimDx + 30
                         End If  'If SpXO > ADs Then      ' se ci sono nuovi form piu a destra dell'attuale allora
 
-                    End If  'If ADs > SpSx Then      ' se parte dei form a destra esce oltre il limite di schermata allora
+                    End If  'If ADs > LimDx Then      ' se parte dei form a destra esce oltre il limite di schermata allora
 
                     Dim FChi As Form
                     For Each FChi In Me.MdiChildren
                         If FChi.Name.Substring(1, 5) = "Battl" Then
                             ' The same SpXL, SpYT pair is applied to every plan window, not only
                             ' to the one clicked.
-                            If AIs < SpDx Then CType(FChi, FBattl).Left = CType(FChi, FBattl).Left + SpXL
-                            If ADs > SpSx Then CType(FChi, FBattl).Left = CType(FChi, FBattl).Left - SpXL
-                            CType(FChi, FBattl).Top = CType(FChi, FBattl).Top - SpYT
+                            If AIs < LimSx Then FChi.Left = FChi.Left + SpXL
+                            If ADs > LimDx Then FChi.Left = FChi.Left - SpXL
+                            FChi.Top = FChi.Top - SpYT
 
                         End If
                     Next
@@ -849,7 +849,7 @@ Public Class FMdi
         End If
     End Sub
 
-    Private Sub TTSBtnColore_Click(sender As Object, e As EventArgs) Handles TSBtnColore.Click
+    Private Sub TSBtnColore_Click(sender As Object, e As EventArgs) Handles TSBtnColore.Click
         Cambia_Colori_di_Base()
     End Sub
 
@@ -875,16 +875,16 @@ Public Class FMdi
         ' QtFormBattl plans, so no more plan windows than that may be open.
         Dim IndexFormBattl(QtFormBattl - 1, 1)
         Dim Testo As Object
-        For Each Form1 As Form In MdiChildren
-            If Form1.Name.Substring(1, 5) = "Battl" Then
+        For Each F As Form In MdiChildren
+            If F.Name.Substring(1, 5) = "Battl" Then
 
-                Dim DataBat() As String = Split(Form1.Text, ":")
+                Dim DataBat() As String = Split(F.Text, ":")
                 Dim NomeBat() As String = Split(DataBat(0), ".")
 
                 ' The number comes from the title, for example "  Battl. 3 : ..." gives " 3 " and
                 ' then 3. A title with no "." makes NomeBat(1) throw.
                 IndexFormBattl(Indexform, 0) = Val(NomeBat(1))
-                IndexFormBattl(Indexform, 1) = Form1.Text
+                IndexFormBattl(Indexform, 1) = F.Text
                 Indexform = Indexform + 1
 
             End If
@@ -916,17 +916,17 @@ Public Class FMdi
 
         For x As Integer = 0 To c - 1 Step 1
 
-            For Each ThisForm2 As Form In MdiChildren
+            For Each F As Form In MdiChildren
                 ' Windows are found again by their full title, so two plans with the same Text
                 ' would both take the first matching slot.
-                If ThisForm2.Text = IndexFormBattl(x, 1) Then
+                If F.Text = IndexFormBattl(x, 1) Then
 
                     'ridimensioniamo tutti Form Battl
 
                     Dim IncremTop As Integer
                     Dim IncremLeft As Integer
 
-                    CType(ThisForm2, FBattl).SuspendLayout()
+                    F.SuspendLayout()
                     Ritardo(100)
 
                     Select Case c
@@ -1047,14 +1047,14 @@ Public Class FMdi
 
                     End Select
 
-                    CType(ThisForm2, FBattl).Top = IncremTop
-                    CType(ThisForm2, FBattl).Left = IncremLeft
-                    CType(ThisForm2, FBattl).Width = FBattlWidthMin
-                    CType(ThisForm2, FBattl).Height = FBattlHeightMin
+                    F.Top = IncremTop
+                    F.Left = IncremLeft
+                    F.Width = FBattlWidthMin
+                    F.Height = FBattlHeightMin
 
                     Indexform = Indexform + 1
 
-                    CType(ThisForm2, FBattl).ResumeLayout()
+                    F.ResumeLayout()
 
                 End If
             Next
@@ -1067,23 +1067,23 @@ Public Class FMdi
     ''' hidden first and made visible again one at a time.
     ''' </summary>
     Private Sub TsdDispForm2_Click(sender As Object, e As EventArgs) Handles TsdDispForm2.Click
-        For Each Form1 As Form In MdiChildren
+        For Each F As Form In MdiChildren
 
-            If Form1.Name.Substring(1, 5) = "Battl" Then
-                CType(Form1, FBattl).SuspendLayout()
-                CType(Form1, FBattl).Visible = False
+            If F.Name.Substring(1, 5) = "Battl" Then
+                F.SuspendLayout()
+                F.Visible = False
             End If
         Next
         Ritardo(200)
-        For Each Form1 As Form In MdiChildren
+        For Each F As Form In MdiChildren
 
-            If Form1.Name.Substring(1, 5) = "Battl" Then
-                CType(Form1, FBattl).Top = 0
-                CType(Form1, FBattl).Left = 0
-                CType(Form1, FBattl).Width = FBattlWidthMax
-                CType(Form1, FBattl).Height = FBattlHeightMax
-                CType(Form1, FBattl).ResumeLayout()
-                CType(Form1, FBattl).Visible = True
+            If F.Name.Substring(1, 5) = "Battl" Then
+                F.Top = 0
+                F.Left = 0
+                F.Width = FBattlWidthMax
+                F.Height = FBattlHeightMax
+                F.ResumeLayout()
+                F.Visible = True
                 Ritardo(100)
             End If
         Next
@@ -1092,24 +1092,24 @@ Public Class FMdi
 
     Private Sub TsdDispForm3_Click(sender As Object, e As EventArgs) Handles TsdDispForm3.Click
 
-        For Each Form1 As Form In MdiChildren
-            If Form1.Name.Substring(1, 5) = "Battl" Then
+        For Each F As Form In MdiChildren
+            If F.Name.Substring(1, 5) = "Battl" Then
 
                 Dim DataBat() As String
-                DataBat = Split(Form1.Text, ":")
+                DataBat = Split(F.Text, ":")
                 Dim NomeBat() As String
                 NomeBat = Split(DataBat(0), ".")
 
                 Dim i As Integer = Val(NomeBat(1))
 
-                CType(Form1, FBattl).SuspendLayout()
+                F.SuspendLayout()
                 Ritardo(100)
                 ' CoordFormBattl columns: 2 is Top, 3 is Left, 5 is Width, 4 is Height.
-                CType(Form1, FBattl).Top = CoordFormBattl(i, 2)
-                CType(Form1, FBattl).Left = CoordFormBattl(i, 3)
-                CType(Form1, FBattl).Width = CoordFormBattl(i, 5)
-                CType(Form1, FBattl).Height = CoordFormBattl(i, 4)
-                CType(Form1, FBattl).ResumeLayout()
+                F.Top = CoordFormBattl(i, 2)
+                F.Left = CoordFormBattl(i, 3)
+                F.Width = CoordFormBattl(i, 5)
+                F.Height = CoordFormBattl(i, 4)
+                F.ResumeLayout()
 
             End If
         Next

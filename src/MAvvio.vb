@@ -159,7 +159,7 @@ Module MAvvio
         Carica_Colori()
         FLogin.BackColor = Col(0)
         FLogin.ForeColor = Col(1)
-        FMdi.Carica_Nomi_Sottostenti_Sui_TsBtn()
+        FMdi.Carica_Nomi_Sottostanti_Sui_TsBtn()
         For Each F As Form In FMdi.MdiChildren
             If TypeOf F Is FBattl Then
                 CType(F, FBattl).Ricolora()
@@ -206,7 +206,7 @@ Module MAvvio
         If StrSock = "" Then StrSock = " Cycles Navigator  V." & ReleasePrg & "   OffLine"
         FMdi.Text = StrSock
         FMdi.Show()
-        FMdi.Carica_Nomi_Sottostenti_Sui_TsBtn()
+        FMdi.Carica_Nomi_Sottostanti_Sui_TsBtn()
 
         ' The plan windows left open are reopened through their own toolbar buttons.
         For N = 1 To QtFormBattl
