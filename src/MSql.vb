@@ -49,20 +49,20 @@ Module MSql
 
             For ContatoreSot = 0 To MVariabili.QtSot
                 If Not SqlReSotRT.Read() Then Exit For
-                If Not IsDBNull(SqlReSotRT.Item("SOTT")) Then MVariabili.SotRT(ContatoreSot, 1) = Trim(CType(SqlReSotRT.Item("SOTT"), String))
+                If Not IsDBNull(SqlReSotRT.Item("SOTT")) Then MVariabili.SotRT(ContatoreSot, 1) = Trim(SqlReSotRT.Item("SOTT"))
                 If MVariabili.ImpInternaz = "US" Then
-                    If Not IsDBNull(SqlReSotRT.Item("LAST")) Then MVariabili.SotRT(ContatoreSot, 2) = Replace(Trim(CType(SqlReSotRT.Item("LAST"), String)), ",", ".")
+                    If Not IsDBNull(SqlReSotRT.Item("LAST")) Then MVariabili.SotRT(ContatoreSot, 2) = Replace(Trim(SqlReSotRT.Item("LAST")), ",", ".")
                 Else
-                    If Not IsDBNull(SqlReSotRT.Item("LAST")) Then MVariabili.SotRT(ContatoreSot, 2) = Trim(CType(SqlReSotRT.Item("LAST"), String))
+                    If Not IsDBNull(SqlReSotRT.Item("LAST")) Then MVariabili.SotRT(ContatoreSot, 2) = Trim(SqlReSotRT.Item("LAST"))
                 End If
 
                 If MVariabili.ImpInternaz = "US" Then
-                    If Not IsDBNull(SqlReSotRT.Item("VARIAZIONE")) Then MVariabili.SotRT(ContatoreSot, 3) = Replace(Trim(CType(SqlReSotRT.Item("VARIAZIONE"), String)), ",", ".")
+                    If Not IsDBNull(SqlReSotRT.Item("VARIAZIONE")) Then MVariabili.SotRT(ContatoreSot, 3) = Replace(Trim(SqlReSotRT.Item("VARIAZIONE")), ",", ".")
                 Else
-                    If Not IsDBNull(SqlReSotRT.Item("VARIAZIONE")) Then MVariabili.SotRT(ContatoreSot, 3) = Trim(CType(SqlReSotRT.Item("VARIAZIONE"), String))
+                    If Not IsDBNull(SqlReSotRT.Item("VARIAZIONE")) Then MVariabili.SotRT(ContatoreSot, 3) = Trim(SqlReSotRT.Item("VARIAZIONE"))
                 End If
 
-                If Not IsDBNull(SqlReSotRT.Item("VOLUME")) Then MVariabili.SotRT(ContatoreSot, 4) = Trim(CType(SqlReSotRT.Item("VOLUME"), String))
+                If Not IsDBNull(SqlReSotRT.Item("VOLUME")) Then MVariabili.SotRT(ContatoreSot, 4) = Trim(SqlReSotRT.Item("VOLUME"))
             Next ContatoreSot
             SqlReSotRT.Close()
             End Using

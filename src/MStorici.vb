@@ -76,9 +76,9 @@ Module MStorici
         Dim SqlCmd As String = ""
         Dim ComandoSql As SqlCommand
         Dim DrSql As SqlDataReader
-        Dim Pr As String = ""
-        Dim Dt As String = ""
-        Dim Fld As String = ""
+        Dim Mt As String = ""
+        Dim Gg As String = ""
+        Dim Ar As String = ""
         Dim Vet As Object
         Dim DtPar As Object
         Dim W As Integer
@@ -142,22 +142,22 @@ Module MStorici
                 ' AM" becomes hour "00" and "12:xx PM" stays "12".
                 If ImpInternaz = "US" Then
                     Vet = Split(DtPrimoRec, " ")
-                    DtPar = Split(CType(Vet(0), String), "/")
-                    Dt = CType(DtPar(1), String)
-                    Pr = CType(DtPar(0), String)
-                    Fld = CType(DtPar(2), String)
-                    If Len(Dt) = 1 Then Dt = "0" & Dt
-                    If Len(Pr) = 1 Then Pr = "0" & Pr
-                    DtPar = Split(CType(Vet(1), String), ":")
-                    DtUltimoOra = CType(DtPar(0), String)
-                    DtUltimoMin = CType(DtPar(1), String)
-                    AMP = CType(Vet(2), String)
+                    DtPar = Split(Vet(0), "/")
+                    Gg = DtPar(1)
+                    Mt = DtPar(0)
+                    Ar = DtPar(2)
+                    If Len(Gg) = 1 Then Gg = "0" & Gg
+                    If Len(Mt) = 1 Then Mt = "0" & Mt
+                    DtPar = Split(Vet(1), ":")
+                    DtUltimoOra = DtPar(0)
+                    DtUltimoMin = DtPar(1)
+                    AMP = Vet(2)
                     If AMP = "PM" And DtUltimoOra <> 12 Then DtUltimoOra = CType(DtUltimoOra, Double) + 12
                     If AMP = "AM" And DtUltimoOra = 12 Then DtUltimoOra = CType(DtUltimoOra, Double) - 12
                     If Len(DtUltimoOra) = 1 Then DtUltimoOra = "0" & DtUltimoOra
                     If Len(DtUltimoMin) = 1 Then DtUltimoMin = "0" & DtUltimoMin
 
-                    DtRicerca = Dt & "/" & Pr & "/" & Fld & " " & DtUltimoOra & ":" & DtUltimoMin & ":" & "00"
+                    DtRicerca = Gg & "/" & Mt & "/" & Ar & " " & DtUltimoOra & ":" & DtUltimoMin & ":" & "00"
                 Else
                     DtRicerca = DtPrimoRec
                 End If
@@ -354,9 +354,9 @@ Module MStorici
         Dim SqlCmd As String = ""
         Dim ComandoSql As SqlCommand
         Dim DrSql As SqlDataReader
-        Dim Pr As String = ""
-        Dim Dt As String = ""
-        Dim Fld As String = ""
+        Dim Mt As String = ""
+        Dim Gg As String = ""
+        Dim Ar As String = ""
         Dim Vet As Object
         Dim DtPar As Object
         Dim Qt, K, W As Integer
@@ -403,30 +403,30 @@ Module MStorici
                 CtrlDataVuota = ""
                 If ForzaturaScaricoDatiCompleto = False Then
                     'Verifica e recupera la data dell'ultimo record locale
-                    If StorLoc(Sot, Tf, 5000, 1) <> "" And StorLoc(Sot, Tf, 5000, 2) <> "" Then
+                    If StorLoc(Sot, Tf, QtMaxStor, 1) <> "" And StorLoc(Sot, Tf, QtMaxStor, 2) <> "" Then
                         ' Slot 5000 is read as the newest local record. CDate and string
                         ' concatenation give a culture-formatted value, so under US settings this
                         ' looks like "3/5/2012 2:30:00 PM" and needs the conversion below.
-                        DtUltimoLoc = CDate(StorLoc(Sot, Tf, 5000, 1)) & " " & CDate(StorLoc(Sot, Tf, 5000, 2))
+                        DtUltimoLoc = CDate(StorLoc(Sot, Tf, QtMaxStor, 1)) & " " & CDate(StorLoc(Sot, Tf, QtMaxStor, 2))
                         ' Same day-first, 24-hour conversion as the search date in
                         ' Carica_Storico_dal_Server.
                         If ImpInternaz = "US" Then
                             Vet = Split(DtUltimoLoc, " ")
-                            DtPar = Split(CType(Vet(0), String), "/")
-                            Dt = CType(DtPar(1), String)
-                            Pr = CType(DtPar(0), String)
-                            Fld = CType(DtPar(2), String)
-                            If Len(Dt) = 1 Then Dt = "0" & Dt
-                            If Len(Pr) = 1 Then Pr = "0" & Pr
-                            DtPar = Split(CType(Vet(1), String), ":")
-                            DtUltimoOra = CType(DtPar(0), String)
-                            DtUltimoMin = CType(DtPar(1), String)
-                            AMP = CType(Vet(2), String)
+                            DtPar = Split(Vet(0), "/")
+                            Gg = DtPar(1)
+                            Mt = DtPar(0)
+                            Ar = DtPar(2)
+                            If Len(Gg) = 1 Then Gg = "0" & Gg
+                            If Len(Mt) = 1 Then Mt = "0" & Mt
+                            DtPar = Split(Vet(1), ":")
+                            DtUltimoOra = DtPar(0)
+                            DtUltimoMin = DtPar(1)
+                            AMP = Vet(2)
                             If AMP = "PM" And DtUltimoOra <> 12 Then DtUltimoOra = CType(DtUltimoOra, Double) + 12
                             If AMP = "AM" And DtUltimoOra = 12 Then DtUltimoOra = CType(DtUltimoOra, Double) - 12
                             If Len(DtUltimoOra) = 1 Then DtUltimoOra = "0" & DtUltimoOra
                             If Len(DtUltimoMin) = 1 Then DtUltimoMin = "0" & DtUltimoMin
-                            CtrlDataVuota = Dt & "/" & Pr & "/" & Fld & " " & DtUltimoOra & ":" & DtUltimoMin & ":" & "00"
+                            CtrlDataVuota = Gg & "/" & Mt & "/" & Ar & " " & DtUltimoOra & ":" & DtUltimoMin & ":" & "00"
                         Else
                             CtrlDataVuota = DtUltimoLoc
                         End If
@@ -527,22 +527,22 @@ Module MStorici
                 ' query parameter.
                 If ImpInternaz = "US" Then
                     Vet = Split(DtDaCaricare, " ")
-                    DtPar = Split(CType(Vet(0), String), "/")
-                    Dt = CType(DtPar(1), String)
-                    Pr = CType(DtPar(0), String)
-                    Fld = CType(DtPar(2), String)
-                    If Len(Dt) = 1 Then Dt = "0" & Dt
-                    If Len(Pr) = 1 Then Pr = "0" & Pr
-                    DtPar = Split(CType(Vet(1), String), ":")
-                    DtUltimoOra = CType(DtPar(0), String)
-                    DtUltimoMin = CType(DtPar(1), String)
-                    AMP = CType(Vet(2), String)
+                    DtPar = Split(Vet(0), "/")
+                    Gg = DtPar(1)
+                    Mt = DtPar(0)
+                    Ar = DtPar(2)
+                    If Len(Gg) = 1 Then Gg = "0" & Gg
+                    If Len(Mt) = 1 Then Mt = "0" & Mt
+                    DtPar = Split(Vet(1), ":")
+                    DtUltimoOra = DtPar(0)
+                    DtUltimoMin = DtPar(1)
+                    AMP = Vet(2)
                     If AMP = "PM" And DtUltimoOra <> 12 Then DtUltimoOra = CType(DtUltimoOra, Double) + 12
                     If AMP = "AM" And DtUltimoOra = 12 Then DtUltimoOra = CType(DtUltimoOra, Double) - 12
                     If Len(DtUltimoOra) = 1 Then DtUltimoOra = "0" & DtUltimoOra
                     If Len(DtUltimoMin) = 1 Then DtUltimoMin = "0" & DtUltimoMin
 
-                    DtRicerca = Dt & "/" & Pr & "/" & Fld & " " & DtUltimoOra & ":" & DtUltimoMin & ":" & "00"
+                    DtRicerca = Gg & "/" & Mt & "/" & Ar & " " & DtUltimoOra & ":" & DtUltimoMin & ":" & "00"
                 Else
                     DtRicerca = DtDaCaricare
                 End If
@@ -593,8 +593,8 @@ Module MStorici
                 ' After Exit For, W is the slot of the row that matched the start date. If the
                 ' loop runs to the end, the For leaves W at 0. Unisce_Storici_Locale_e_Server
                 ' reads this value from slot (0, 0) and copies server rows from W up to QtMaxStor.
-                StorSql(Sot, Tf, 0, 0) = CType(W, String) 'Memorizza l'index della data all'interno dello StorSql
-                StorLoc(Sot, Tf, 0, 0) = CType(IndDtPrimoGiPar, String) 'Memorizza l'index della data all'interno dello StorLoc
+                StorSql(Sot, Tf, 0, 0) = W 'Memorizza l'index della data all'interno dello StorSql
+                StorLoc(Sot, Tf, 0, 0) = IndDtPrimoGiPar 'Memorizza l'index della data all'interno dello StorLoc
             Next
         Next
 
@@ -702,19 +702,19 @@ Module MStorici
                                 ' to 24-hour "HH:mm". E.g. "03/05/2012" and "2:30:00 PM" give
                                 ' "05/03/12" and "14:30". This is the reverse of the conversion in
                                 ' Carica_Storico_Locale.
-                                Vet = Split(Trim(CType(Stor(Sot, Tf, Index, 1), String)), " ")
-                                Str = Split(CType(Vet(0), String), "/")
-                                Gg = CType(Str(1), String)
-                                Mt = CType(Str(0), String)
-                                Ar = CType(Str(2), String)
+                                Vet = Split(Trim(Stor(Sot, Tf, Index, 1)), " ")
+                                Str = Split(Vet(0), "/")
+                                Gg = Str(1)
+                                Mt = Str(0)
+                                Ar = Str(2)
                                 If Len(Gg) = 1 Then Gg = "0" & Gg
                                 If Len(Mt) = 1 Then Mt = "0" & Mt
 
-                                Vet = Split(Trim(CType(Stor(Sot, Tf, Index, 2), String)), " ")
-                                Str = Split(CType(Vet(0), String), ":")
-                                Ora = CType(Str(0), String)
-                                MinSec = CType(Str(1), String)
-                                AMP = CType(Vet(UBound(Vet)), String) 'un orario senza AM/PM (dagli ultimi record) resta com'e'
+                                Vet = Split(Trim(Stor(Sot, Tf, Index, 2)), " ")
+                                Str = Split(Vet(0), ":")
+                                Ora = Str(0)
+                                MinSec = Str(1)
+                                AMP = Vet(UBound(Vet)) 'un orario senza AM/PM (dagli ultimi record) resta com'e'
                                 If AMP = "PM" And Ora <> 12 Then Ora = CType(Ora, Double) + 12
                                 If AMP = "AM" And Ora = 12 Then Ora = CType(Ora, Double) - 12
                                 If Len(Ora) = 1 Then Ora = "0" & Ora
@@ -723,15 +723,15 @@ Module MStorici
                                 M = Gg & "/" & Mt & "/" & Right(Ar, 2)
                                 N = Ora & ":" & MinSec
                             Else
-                                M = Trim(CType(Stor(Sot, Tf, Index, 1), String))
-                                N = Trim(CType(Stor(Sot, Tf, Index, 2), String))
+                                M = Trim(Stor(Sot, Tf, Index, 1))
+                                N = Trim(Stor(Sot, Tf, Index, 2))
                             End If
                         Else
-                            M = Trim(CType(Stor(Sot, Tf, Index, 1), String))
-                            N = Trim(CType(Stor(Sot, Tf, Index, 2), String))
+                            M = Trim(Stor(Sot, Tf, Index, 1))
+                            N = Trim(Stor(Sot, Tf, Index, 2))
                         End If
-                        Ch = Trim(CType(Replace(CType(Stor(Sot, Tf, Index, 3), String), ",", "."), String))
-                        Vl = Trim(CType(Stor(Sot, Tf, Index, 4), String))
+                        Ch = Trim(Replace(Stor(Sot, Tf, Index, 3), ",", "."))
+                        Vl = Trim(Stor(Sot, Tf, Index, 4))
                         File.WriteLine(Index & ";" & M & ";" & N & ";" & Ch & ";" & Vl)
                     Next
                     File.Close()
@@ -757,9 +757,9 @@ Module MStorici
         Dim SqlCmd As String = ""
         Dim ComandoSql As SqlCommand
         Dim DrSql As SqlDataReader
-        Dim Pr As String = ""
-        Dim Dt As String = ""
-        Dim Fld As String = ""
+        Dim Mt As String = ""
+        Dim Gg As String = ""
+        Dim Ar As String = ""
         Dim VetDt() As Object
         Dim Vet() As Object
 
@@ -782,12 +782,12 @@ Module MStorici
                     ' "3/5/2012" becomes "05/03/2012". The close gets "." as its decimal
                     ' separator.
                     VetDt = Split(Vet(0), "/")
-                    Pr = CType(VetDt(0), String)
-                    Dt = CType(VetDt(1), String)
-                    Fld = CType(VetDt(2), String)
-                    If Len(Pr) = 1 Then Pr = "0" & Pr
-                    If Len(Dt) = 1 Then Dt = "0" & Dt
-                    UltimiRec(Sot, 1, 1) = Dt & "/" & Pr & "/" & Fld
+                    Mt = VetDt(0)
+                    Gg = VetDt(1)
+                    Ar = VetDt(2)
+                    If Len(Mt) = 1 Then Mt = "0" & Mt
+                    If Len(Gg) = 1 Then Gg = "0" & Gg
+                    UltimiRec(Sot, 1, 1) = Gg & "/" & Mt & "/" & Ar
                     UltimiRec(Sot, 1, 3) = Replace(Vet(2), ",", ".") 'Chiusura
                 Else
                     UltimiRec(Sot, 1, 1) = Vet(0) 'Data
@@ -801,12 +801,12 @@ Module MStorici
                 Vet = Split(DrSql("TF5m"), ";")
                 If ImpInternaz = "US" Then
                     VetDt = Split(Vet(0), "/")
-                    Pr = CType(VetDt(0), String)
-                    Dt = CType(VetDt(1), String)
-                    Fld = CType(VetDt(2), String)
-                    If Len(Pr) = 1 Then Pr = "0" & Pr
-                    If Len(Dt) = 1 Then Dt = "0" & Dt
-                    UltimiRec(Sot, 2, 1) = Dt & "/" & Pr & "/" & Fld
+                    Mt = VetDt(0)
+                    Gg = VetDt(1)
+                    Ar = VetDt(2)
+                    If Len(Mt) = 1 Then Mt = "0" & Mt
+                    If Len(Gg) = 1 Then Gg = "0" & Gg
+                    UltimiRec(Sot, 2, 1) = Gg & "/" & Mt & "/" & Ar
                     UltimiRec(Sot, 2, 3) = Replace(Vet(2), ",", ".") 'Chiusura
                 Else
                     UltimiRec(Sot, 2, 1) = Vet(0) 'Data
@@ -820,12 +820,12 @@ Module MStorici
                 Vet = Split(DrSql("TF15m"), ";")
                 If ImpInternaz = "US" Then
                     VetDt = Split(Vet(0), "/")
-                    Pr = CType(VetDt(0), String)
-                    Dt = CType(VetDt(1), String)
-                    Fld = CType(VetDt(2), String)
-                    If Len(Pr) = 1 Then Pr = "0" & Pr
-                    If Len(Dt) = 1 Then Dt = "0" & Dt
-                    UltimiRec(Sot, 3, 1) = Dt & "/" & Pr & "/" & Fld
+                    Mt = VetDt(0)
+                    Gg = VetDt(1)
+                    Ar = VetDt(2)
+                    If Len(Mt) = 1 Then Mt = "0" & Mt
+                    If Len(Gg) = 1 Then Gg = "0" & Gg
+                    UltimiRec(Sot, 3, 1) = Gg & "/" & Mt & "/" & Ar
                     UltimiRec(Sot, 3, 3) = Replace(Vet(2), ",", ".") 'Chiusura
                 Else
                     UltimiRec(Sot, 3, 1) = Vet(0) 'Data
@@ -839,12 +839,12 @@ Module MStorici
                 Vet = Split(DrSql("TF1h"), ";")
                 If ImpInternaz = "US" Then
                     VetDt = Split(Vet(0), "/")
-                    Pr = CType(VetDt(0), String)
-                    Dt = CType(VetDt(1), String)
-                    Fld = CType(VetDt(2), String)
-                    If Len(Pr) = 1 Then Pr = "0" & Pr
-                    If Len(Dt) = 1 Then Dt = "0" & Dt
-                    UltimiRec(Sot, 4, 1) = Dt & "/" & Pr & "/" & Fld
+                    Mt = VetDt(0)
+                    Gg = VetDt(1)
+                    Ar = VetDt(2)
+                    If Len(Mt) = 1 Then Mt = "0" & Mt
+                    If Len(Gg) = 1 Then Gg = "0" & Gg
+                    UltimiRec(Sot, 4, 1) = Gg & "/" & Mt & "/" & Ar
                     UltimiRec(Sot, 4, 3) = Replace(Vet(2), ",", ".") 'Chiusura
                 Else
                     UltimiRec(Sot, 4, 1) = Vet(0) 'Data
@@ -858,12 +858,12 @@ Module MStorici
                 Vet = Split(DrSql("TF1d"), ";")
                 If ImpInternaz = "US" Then
                     VetDt = Split(Vet(0), "/")
-                    Pr = CType(VetDt(0), String)
-                    Dt = CType(VetDt(1), String)
-                    Fld = CType(VetDt(2), String)
-                    If Len(Pr) = 1 Then Pr = "0" & Pr
-                    If Len(Dt) = 1 Then Dt = "0" & Dt
-                    UltimiRec(Sot, 5, 1) = Dt & "/" & Pr & "/" & Fld
+                    Mt = VetDt(0)
+                    Gg = VetDt(1)
+                    Ar = VetDt(2)
+                    If Len(Mt) = 1 Then Mt = "0" & Mt
+                    If Len(Gg) = 1 Then Gg = "0" & Gg
+                    UltimiRec(Sot, 5, 1) = Gg & "/" & Mt & "/" & Ar
                     UltimiRec(Sot, 5, 3) = Replace(Vet(2), ",", ".") 'Chiusura
                 Else
                     UltimiRec(Sot, 5, 1) = Vet(0) 'Data
@@ -897,7 +897,7 @@ Module MStorici
             For Tf = 1 To QtTF
                 ' Slot 5000 of Stor and UltimiRec(Sot, Tf) must both hold a parseable date and
                 ' time here, or CDate throws.
-                DtUltimoRecStor = CDate(Stor(Sot, Tf, 5000, 1)) & " " & CDate(Stor(Sot, Tf, 5000, 2))
+                DtUltimoRecStor = CDate(Stor(Sot, Tf, QtMaxStor, 1)) & " " & CDate(Stor(Sot, Tf, QtMaxStor, 2))
                 DtUltimoRecAg = CDate(UltimiRec(Sot, Tf, 1)) & " " & CDate(UltimiRec(Sot, Tf, 2))
                 'Aggiorna lo storico locale con l'ultimo record se la data è più recente
                 If CDate(DtUltimoRecAg) > CDate(DtUltimoRecStor) Then
@@ -912,10 +912,10 @@ Module MStorici
                         Stor(Sot, Tf, K, 3) = Stor(Sot, Tf, K + 1, 3)
                         Stor(Sot, Tf, K, 4) = Stor(Sot, Tf, K + 1, 4)
                     Next
-                    Stor(Sot, Tf, 5000, 1) = UltimiRec(Sot, Tf, 1)
-                    Stor(Sot, Tf, 5000, 2) = UltimiRec(Sot, Tf, 2)
-                    Stor(Sot, Tf, 5000, 3) = UltimiRec(Sot, Tf, 3)
-                    Stor(Sot, Tf, 5000, 4) = UltimiRec(Sot, Tf, 4)
+                    Stor(Sot, Tf, QtMaxStor, 1) = UltimiRec(Sot, Tf, 1)
+                    Stor(Sot, Tf, QtMaxStor, 2) = UltimiRec(Sot, Tf, 2)
+                    Stor(Sot, Tf, QtMaxStor, 3) = UltimiRec(Sot, Tf, 3)
+                    Stor(Sot, Tf, QtMaxStor, 4) = UltimiRec(Sot, Tf, 4)
                 End If
             Next
         Next
