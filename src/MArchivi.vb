@@ -2,14 +2,13 @@ Module MArchivi
     '---------------------------------
     '        DATI DEI BATTLEPLAN
     '---------------------------------
-    '3
     'DATI COORDINATE FORM BATTLEPLAN : si utilizzano 6 kolonne moltiplicato per il Càmpo FForm
     ' 1  Linea Form visibile l=0; 2  Linea Form.Top; 3 Linea Form.Left; 4 Linea Form.Height; 5 Linea Form.Width; 6 Linea Form.Clientheight
     Public Sub Carica_Dati_Coord_Form_Dei_Battleplan()
         ' Loads the window state of each chart from columns C1 to C5 of Tab1 in C3System1.mdb. Row
         ' ID N goes to CoordFormBattl(N, 1) through (N, 5). Column 0 and row 0 keep their defaults
         ' from the ReDim, which also discards earlier values.
-        Dim Selezionato As Boolean, COMANDO As String, STRINGA As String, N As Integer
+        Dim N As Integer
 
         'REDIM COORDINATE FORM DEI BATTLEPLAN : righe= Qt Form battlepln colonne= 1 visibile. 2 top; 3 left; 4 height; 5 width; 6 clientheight
         ReDim Cycles_Navigator.CoordFormBattl(Cycles_Navigator.QtFormBattl, 5)
@@ -73,7 +72,6 @@ Module MArchivi
         End Try
 
     End Sub
-    '3.1
     Public Sub Salva_Dati_Coord_Form_Dei_Battleplan(ByVal NForm As Integer, ByVal FVis As Integer, ByVal FTop As Double, ByVal FLeft As Double, ByVal FHeight As Double, ByVal FWidth As Double)
         ' Writes one chart's window state back to the row with ID = NForm, using the numbers
         ' inline in the statement. If no row has that ID, the UPDATE matches nothing and returns
@@ -114,14 +112,12 @@ Module MArchivi
             MessageBox.Show("Errore nel Salvataggio delle Coordinate Form del Battleplan")
         End Try
     End Sub
-    '4
     'DATI BATTLEPLAN DEI FORM
     Public Sub Carica_Dati_Battleplan_dei_Form()
         ' Loads the cycle parameters of each chart from Tab1 of C3System1.mdb, one row per chart
         ' with ID 1 to QtFormBattl, into DatiBattlForm. The same rows hold the window coordinates
         ' in C1 to C5, read by Carica_Dati_Coord_Form_Dei_Battleplan.
-        Dim Selezionato As Boolean, COMANDO As String, STRINGA As String, N As Integer
-        Dim N1 As Byte, N2 As Byte
+        Dim N As Integer
 
 
         ' ReDim without Preserve clears the whole array. Any column not assigned below stays at
@@ -382,7 +378,6 @@ Module MArchivi
         End Try
 
     End Sub
-    '3.3
     ' SALVATAGGIO  DATI BATTLEPLAN DEI FORM  
     Public Sub Salva_Dati_Battleplan_dei_Form(ByVal NForm As Integer, ByVal NSot As Integer, ByVal NBattl As Integer, ByVal Tempi As Integer, ByVal Sottociclo As Integer, ByVal Tendenza As Integer, ByVal Durata As Integer, ByVal Proporzione As Double, ByVal ColorBattl As Integer, ByVal PosSotHMin As Integer, ByVal PosSotH As Integer, ByVal PosSotHMax As Integer, ByVal ExtraDurataMin As Integer, ByVal ExtraDurata As Integer, ByVal ExtraDurataMax As Integer, ByVal CompSotMin As Integer, ByVal CompSot As Integer, ByVal CompsotMax As Integer, ByVal PosSotVMin As Integer, ByVal PosSotV As Integer, ByVal PosSotVMax As Integer, ByVal DataOraUltDato As String, ByVal TipoPuntatore As Integer, ByVal TipoLineaStorGraf As Integer, ByVal LineeDivisorieGiorni As Integer, ByVal VisBtnComandi As Integer)
         ' Writes all cycle parameters of chart NForm in a single UPDATE on the row with ID =
@@ -457,7 +452,6 @@ Module MArchivi
 
         End Try
     End Sub
-    '5
     '---------------------------------
     '          INDICATORI
     '---------------------------------
@@ -467,8 +461,8 @@ Module MArchivi
         ' Loads on/off switches from Tab1 of C3System2.mdb. Row ID N is chart N, and column Cx
         ' goes to Indicatore(x, N, 0, 0). Only a stored 1 means on; 0, any other number and null
         ' all mean off.
-        Dim Selezionato As Boolean, COMandO As String, STRINGA As String, N As Integer, N1 As Integer
-        Dim x As Integer, y As Integer
+        Dim N As Integer
+        Dim x As Integer
         Dim cnSIS As OleDb.OleDbConnection
         Dim cmdSIS As OleDb.OleDbCommand
         Dim drSIS As OleDb.OleDbDataReader
@@ -736,7 +730,7 @@ Module MArchivi
         End Try
     End Sub
 
-    '6.3 salva singoli Dati dei Singoli Indicatori TAB1 BATTLEPLAN IN SYSTEM- NInd=numero dell'indicatore
+    'salva singoli Dati dei Singoli Indicatori TAB1 BATTLEPLAN IN SYSTEM- NInd=numero dell'indicatore
     'es. NInd=20 significa Nodi di Battlerollo 
     Public Sub Salva_Dati_Indicatori(ByVal NInd As Integer, ByVal NForm As Integer)
         ' Stores one switch in column "C" & NInd, so NInd has to name an existing column, e.g.
@@ -789,12 +783,11 @@ Module MArchivi
 
 
     End Sub
-    '9
     'DATI VARI IN C3SYSTEM3
     Public Sub Carica_Dati_Vari()
         ' Loads the 16 custom colours from Tab1 and the colour-combination switch from Tab2 of
         ' C3System3.mdb. Each part has its own Try, so a failure on Tab1 still lets Tab2 load.
-        Dim Selezionato As Boolean, COMandO As String, STRINGA As String, N As Integer
+        Dim N As Integer
         Dim cnSIS As OleDb.OleDbConnection
         Dim cmdSIS As OleDb.OleDbCommand
         Dim drSIS As OleDb.OleDbDataReader
@@ -890,7 +883,7 @@ Module MArchivi
 
     End Sub
     ' SALVATAGGIO DATI TAB1
-    '9.3 Salva Dati Vari colori personalizzati
+    'Salva Dati Vari colori personalizzati
     Public Sub Salva_Dati_Vari_Tab1()
         ' Writes the 16 custom colours back, row ID N from ColPers(N - 1). One command is reused
         ' and only its text changes, since no parameters are added.
@@ -938,7 +931,7 @@ Module MArchivi
         End Try
     End Sub
     ' SALVATAGGIO DATI TAB2
-    '9.45 Salva Dati Vari combinazione fissa o variabile dei colori
+    'Salva Dati Vari combinazione fissa o variabile dei colori
     Public Sub Salva_Dati_Vari_Tab2()
 
         ' Writes CombColori into the single row with ID 1 of Tab2.
@@ -978,13 +971,10 @@ Module MArchivi
             MessageBox.Show("Errore nel Salvataggio dei Dati Vari2")
         End Try
     End Sub
-    '11
     'DATI USER ID IN C3SYSTEM3
     Public Sub Carica_User_Id()
         ' Restores the remember flag and the remembered login name from row ID 1 of Tab3 in
         ' C3System3.mdb into FLogin.
-        Dim Selezionato As Boolean, COMandO As String, STRINGA As String, N As Integer
-        Dim N1 As Byte, N2 As Byte
 
 
         Dim cnSIS As OleDb.OleDbConnection
@@ -1044,7 +1034,6 @@ Module MArchivi
 
     End Sub
     ' SALVATAGGIO DATI TAB3
-    '11.3
     Public Sub Salva_User_Id()
 
         ' Saves the remember flag and the name with two UPDATEs on row ID 1. When remembering is
@@ -1115,7 +1104,6 @@ Module MArchivi
             MessageBox.Show("Errore nel Salvataggio dei Dati User")
         End Try
     End Sub
-    '12
     '---------------------------------
     '         LINEE COLORE
     '---------------------------------
@@ -1125,9 +1113,8 @@ Module MArchivi
         ' 0, 0) is the background colour from C0, and each column from C1 holds one line as a
         ' ;-separated text. There is no ReDim here, so the array must already have room for
         ' QtFormBattl rows, the line count and a third index up to 6.
-        Dim Selezionato As Boolean, COMANDO As String, STRINGA As String, N As Integer
+        Dim N As Integer
         Dim Riga As Integer
-        Dim RECORDLETTO() As String
         Dim Lett As Object
 
         Dim cnSIS As OleDb.OleDbConnection
@@ -1316,7 +1303,6 @@ Module MArchivi
         End Try
     End Sub
 
-    '12.2
     '---------------------------------
     '       GRADUAZIONI
     '---------------------------------
@@ -1325,9 +1311,8 @@ Module MArchivi
         ' Loads distance-grid styles with the same layout as the lines, from Tab2 of C3System4.mdb
         ' into DistGrafBattl. C0 is the background and each later column is
         ' flag;colour;period;thickness;low;high.
-        Dim Selezionato As Boolean, COMANDO As String, STRINGA As String, N As Integer
+        Dim N As Integer
         Dim Riga As Integer
-        Dim RECORDLETTO() As String
         Dim Lett As Object
 
         Dim cnSIS As OleDb.OleDbConnection
@@ -1497,14 +1482,13 @@ Module MArchivi
             MessageBox.Show("Errore nel Salvataggio dei Dati delle Distanze")
         End Try
     End Sub
-    '2 Graduazioni TESTO SCRITTE ABC
+    'Graduazioni TESTO SCRITTE ABC
     Public Sub Carica_Dati_Abc()
         ' Loads text-label styles from Tab3 of C3System4.mdb into AbcGrafBattl, QtAbc entries per
         ' chart. Each text has five fields, flag;colour;period;thickness;low, so the third index
         ' runs to 5.
-        Dim Selezionato As Boolean, COMANDO As String, STRINGA As String, N As Integer
+        Dim N As Integer
         Dim Riga As Integer
-        Dim RECORDLETTO() As String
         Dim Lett As Object
 
         Dim cnSIS As OleDb.OleDbConnection
@@ -1674,13 +1658,12 @@ Module MArchivi
         End Try
     End Sub
 
-    '12.2.3  fibonacci (TAB4)
+    'fibonacci (TAB4)
     Public Sub Carica_Dati_Fibonacci()
         ' Loads Fibonacci level styles from Tab4 of C3System4.mdb into FibonGrafBattl, QtFibonacci
         ' entries per chart. Each uses the same five-field text as the labels.
-        Dim Selezionato As Boolean, COMANDO As String, STRINGA As String, N As Integer
+        Dim N As Integer
         Dim Riga As Integer
-        Dim RECORDLETTO() As String
         Dim Lett As Object
 
         Dim cnSIS As OleDb.OleDbConnection
