@@ -52,12 +52,11 @@ Module MIndicatori1
 
     Sub Indicatore_Volumi(ByVal NForm As Integer, ByVal NSot As Integer, ByVal NBattl As Integer)
         Dim I, XA, XB, NumCol, StSup, StInf As Integer
-        Dim XFin, XIni As Double
-        Dim MaxVolume, VolMedioGiornaliero, SommaVolMedioGiornaliero() As Double
+        Dim PrezzoMin, PrezzoMax As Double
+        Dim QtaCelle, SommaVolMedioGiornaliero() As Double
         Dim DifCellaValNext() As Integer
-        Dim QtaCelleVolume, SommaDifCellaValNext As Integer
+        Dim CellaPrezzo As Integer
         Dim Correz As Double
-        Dim CoordVolumi(,) As Double
 
         Try
             ' Correz is the price width of one volume cell, chosen by NSot and NBattl. Any NSot
@@ -140,27 +139,25 @@ Module MIndicatori1
                 Application.DoEvents()
             Next
 
-            ' After this loop XIni holds the highest and XFin the lowest value of the last
+            ' After this loop PrezzoMax holds the highest and PrezzoMin the lowest value of the last
             ' DatiBattlForm(NForm, 10) bars.
-            XFin = Stor(NSot, NumCol, QtMaxStor, 3)
-            XIni = XFin
+            PrezzoMin = Stor(NSot, NumCol, QtMaxStor, 3)
+            PrezzoMax = PrezzoMin
             For I = 2 To DatiBattlForm(NForm, 10)
-                If Stor(NSot, NumCol, QtMaxStor - I + 1, 3) > XIni Then XIni = Stor(NSot, NumCol, QtMaxStor - I + 1, 3)
-                If Stor(NSot, NumCol, QtMaxStor - I + 1, 3) < XFin Then XFin = Stor(NSot, NumCol, QtMaxStor - I + 1, 3)
+                If Stor(NSot, NumCol, QtMaxStor - I + 1, 3) > PrezzoMax Then PrezzoMax = Stor(NSot, NumCol, QtMaxStor - I + 1, 3)
+                If Stor(NSot, NumCol, QtMaxStor - I + 1, 3) < PrezzoMin Then PrezzoMin = Stor(NSot, NumCol, QtMaxStor - I + 1, 3)
                 Application.DoEvents()
             Next
 
             ' Number of cells covering the range, both ends included. Example: low 100, high
             ' 102.5, Correz 0.5 gives Int(5) + 1 = 6 cells.
-            MaxVolume = Int((XIni - XFin) / Correz) + 1
-            ReDim CoordVolumi(0, 0)
-            ReDim CoordVolumi(CInt(MaxVolume), 2)
+            QtaCelle = Int((PrezzoMax - PrezzoMin) / Correz) + 1
 
-            ' Index 0 of slot 3 holds the cell count. Indexes 1 to MaxVolume hold each cell's
+            ' Index 0 of slot 3 holds the cell count. Indexes 1 to QtaCelle hold each cell's
             ' price level, starting at the low: 100, 100.5 … 102.5 in the example above.
-            Indicatore(5, NForm, 3, 0) = MaxVolume
-            For I = 1 To CInt(MaxVolume)
-                Indicatore(5, NForm, 3, I) = XFin + (I - 1) * Correz
+            Indicatore(5, NForm, 3, 0) = QtaCelle
+            For I = 1 To CInt(QtaCelle)
+                Indicatore(5, NForm, 3, I) = PrezzoMin + (I - 1) * Correz
                 Application.DoEvents()
             Next
             ' Slot 4 is summed afresh on every calculation.
@@ -170,26 +167,26 @@ Module MIndicatori1
 
             For I = 1 To DatiBattlForm(NForm, 10)
                 ' Cell of this bar's value: whole cells from the low, plus 1, as the levels above
-                ' start at index 1 (the high falls in cell MaxVolume).
-                QtaCelleVolume = Int((Stor(NSot, NumCol, QtMaxStor - I + 1, 3) - XFin) / Correz) + 1
+                ' start at index 1 (the high falls in cell QtaCelle).
+                CellaPrezzo = Int((Stor(NSot, NumCol, QtMaxStor - I + 1, 3) - PrezzoMin) / Correz) + 1
                 ' A rising bar fills cells from its own offset downward across the span it moved.
                 ' A falling bar fills cells upward from its offset.
                 If DifCellaValNext(I) > 0 Then
-                    StSup = QtaCelleVolume - DifCellaValNext(I) + 1
+                    StSup = CellaPrezzo - DifCellaValNext(I) + 1
                     ' If the span would reach below cell 1, only the bar's own cell receives
                     ' volume.
-                    If StSup < 1 Then StSup = QtaCelleVolume
+                    If StSup < 1 Then StSup = CellaPrezzo
 
-                    For XA = StSup To QtaCelleVolume
+                    For XA = StSup To CellaPrezzo
                         Indicatore(5, NForm, 4, XA) = Indicatore(5, NForm, 4, XA) + SommaVolMedioGiornaliero(I)
                         Application.DoEvents()
                     Next
                 Else
                     ' The span has at least one cell because a zero move was set to 1 above.
-                    StInf = QtaCelleVolume + Math.Abs(DifCellaValNext(I)) - 1
-                    If StInf < QtaCelleVolume Then StInf = QtaCelleVolume
+                    StInf = CellaPrezzo + Math.Abs(DifCellaValNext(I)) - 1
+                    If StInf < CellaPrezzo Then StInf = CellaPrezzo
 
-                    For XB = QtaCelleVolume To StInf
+                    For XB = CellaPrezzo To StInf
                         Indicatore(5, NForm, 4, XB) = Indicatore(5, NForm, 4, XB) + SommaVolMedioGiornaliero(I)
                         Application.DoEvents()
                     Next
@@ -1043,7 +1040,7 @@ Module MIndicatori1
     End Sub
     Private Sub Velocità_Ciclica(ByVal NInd As Integer, ByVal NForm As Integer, ByVal NSot As Integer, ByVal NBattl As Integer)
         Dim I, J, CoordIni, CoordFin, NumCol, Numperc, IndAllineaz As Integer
-        Dim MedVelCell(0), AllineaSumVel As Double
+        Dim MedVelCell(0) As Double
         If Indicatore(1, NForm, 0, 0) = True Then
             Select Case NInd
                 Case 20 : IndAllineaz = Int(DBattl(NSot, NBattl, 7) / 2)
@@ -1193,8 +1190,8 @@ Module MIndicatori1
 
     '******************************************************************************************************************************************
     Sub Velocità_Centrata(ByVal NInd As Integer, ByVal NForm As Integer, ByVal NSot As Integer, ByVal NBattl As Integer)
-        Dim I, J, CoordFin, CoordIni, Correz, Meta, NumCol, Sup1, Sup2, IndAllineaz As Integer
-        Dim MedVelCell(0), AllineaSumVel As Double
+        Dim I, J, CoordFin, CoordIni, Correz, Meta, NumCol, IndAllineaz As Integer
+        Dim MedVelCell(0) As Double
         Dim VelCellIniz() As Double
 
         If Indicatore(1, NForm, 0, 0) = True Then
