@@ -29,7 +29,7 @@ Public Class FStorico
 
     End Sub
 
-    Private Sub CmbStoSot_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmbStorSot.SelectedIndexChanged
+    Private Sub CmbStorSot_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmbStorSot.SelectedIndexChanged
 
         ' SelectedIndex starts at 0 while names and Stor start at 1; no selection gives 0.
         NSot = CmbStorSot.SelectedIndex + 1
@@ -40,7 +40,7 @@ Public Class FStorico
 
     End Sub
 
-    Private Sub CmbStoTF_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmbStorTF.SelectedIndexChanged
+    Private Sub CmbStorTF_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmbStorTF.SelectedIndexChanged
 
         NSot = CmbStorSot.SelectedIndex + 1
         NTF = CmbStorTF.SelectedIndex + 1
