@@ -17,14 +17,12 @@ Public Class FMdi
         Yellow = 3  'PBS_PAUSED = 3     -> Yellow color
     End Enum
 
-    ' Thread ThreadVisQuoteSott   -> nel modulo (ok) in spazio mdi di FRealTime (ok)
     Public ThreadSqlRealTime As System.Threading.Thread = Nothing
     ''' <summary>
     ''' Each field holds the last worker thread of its kind, or Nothing. FormClosing aborts whatever
     ''' is still referenced.
     ''' </summary>
     Public ThreadDataOra As System.Threading.Thread = Nothing
-    ' Thread ThreadVisQuoteSott   -> nel modulo (ok) in spazio mdi di FRealTime (ok)
     Public ThreadSocket As System.Threading.Thread = Nothing
 
 
