@@ -45,8 +45,8 @@ Partial Public Class FBattl
     End Sub
 
     Private Sub Salva_Coordinate_Form_Visibile()
-        Dim Aclose As Integer = 1
-        Salva_Dati_Coord_Form_Dei_Battleplan(NForm, Aclose, Me.Top, Me.Left, Me.Height, Me.Width)
+        Dim Visibile As Integer = 1
+        Salva_Dati_Coord_Form_Dei_Battleplan(NForm, Visibile, Me.Top, Me.Left, Me.Height, Me.Width)
     End Sub
 
     Private Sub Carica_Dati_Form()

@@ -853,7 +853,7 @@ Public Class FMdi
 
 
     ''' <summary>
-    ''' Grid arrangement. c is the number of open plans, and it sets the number of columns: 1-6 give
+    ''' Grid arrangement. Aperte is the number of open plans, and it sets the number of columns: 1-6 give
     ''' 2, 7-9 give 3, 10-12 give 4, 13-15 give 5, 16-18 give 6, 19-21 give 7 and 22-24 give 8.
     ''' There are at most 3 rows, and each cell is FBattlWidthMin by FBattlHeightMin.
     ''' </summary>
@@ -909,10 +909,10 @@ Public Class FMdi
             Next
         Next
 
-        Dim c As Integer = Indexform
+        Dim Aperte As Integer = Indexform
         Indexform = 0
 
-        For x As Integer = 0 To c - 1 Step 1
+        For x As Integer = 0 To Aperte - 1 Step 1
 
             For Each F As Form In MdiChildren
                 ' Windows are found again by their full title, so two plans with the same Text
@@ -927,7 +927,7 @@ Public Class FMdi
                     F.SuspendLayout()
                     Ritardo(100)
 
-                    Select Case c
+                    Select Case Aperte
 
                         Case 1, 2, 3, 4, 5, 6
 

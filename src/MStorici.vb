@@ -84,7 +84,7 @@ Module MStorici
         Dim W As Integer
         Dim DtUltimoRec As String = ""
         Dim DtUltimoVal As String
-        Dim GiornoMsec As String
+        Dim OraMin As String
         Dim ComparaDtPrimoRec As String
         Dim DtUltimoOra As String = ""
         Dim DtUltimoMin As String = ""
@@ -176,7 +176,7 @@ Module MStorici
                 If ProgBarrLoginValue <= FLogin.ProgressBar1.Maximum Then FLogin.ProgressBar1.Value = ProgBarrLoginValue
                 Ritardo(200)
                 DtUltimoVal = ""
-                GiornoMsec = ""
+                OraMin = ""
                 ComparaDtPrimoRec = ""
                 ' Rows arrive newest first and fill slots from QtMaxStor downward. Every pass
                 ' expects a row, so the stop row must be reached before the reader runs out.
@@ -189,19 +189,19 @@ Module MStorici
                             ' Under US settings the time passes through CDate and CStr, e.g.
                             ' "2:30:00 PM". Salva_Storici_in_Locale later splits it on " " and ":"
                             ' to get "14:30" back.
-                            GiornoMsec = CStr(CDate(Hour(Trim(DrSql("DataOra"))) & ":" & Minute(Trim(DrSql("DataOra"))))) 'recupera ora e min
+                            OraMin = CStr(CDate(Hour(Trim(DrSql("DataOra"))) & ":" & Minute(Trim(DrSql("DataOra"))))) 'recupera ora e min
                         Else
                             ' Non-US settings keep "dd/MM/", the two-digit year and "HH:mm". E.g.
                             ' "05/03/2012 14.30.00" gives "05/03/12" and "14:30". The date relies on
                             ' the zero-padded form; the time comes from the value, as a row at midnight
                             ' reads as the date alone.
                             DtUltimoVal = Trim(DrSql("DataOra")).Substring(0, 6) & Trim(DrSql("DataOra")).Substring(8, 2) 'prende i primi 6 caratteri e le ultime 2 cifre dell'anno
-                            GiornoMsec = Replace(Format(DrSql("DataOra"), "HH:mm"), ".", ":") 'ora e minuti (a mezzanotte il testo della data non ha l'ora)
+                            OraMin = Replace(Format(DrSql("DataOra"), "HH:mm"), ".", ":") 'ora e minuti (a mezzanotte il testo della data non ha l'ora)
                         End If
                     End If
 
                     If IsDBNull(DrSql("DataOra")) = False Then Stor(Sot, Tf, W, 1) = DtUltimoVal
-                    If IsDBNull(DrSql("DataOra")) = False Then Stor(Sot, Tf, W, 2) = GiornoMsec
+                    If IsDBNull(DrSql("DataOra")) = False Then Stor(Sot, Tf, W, 2) = OraMin
                     If ImpInternaz = "US" Then
                         If IsDBNull(DrSql("Chiusura")) = False Then Stor(Sot, Tf, W, 3) = Replace(Trim(DrSql("Chiusura")), ",", ".")
                     Else
@@ -365,12 +365,12 @@ Module MStorici
         Dim DtUltimoRec As String = ""
         Dim DtUltimoLoc As String = ""
         Dim DtUltimoVal As String
-        Dim GiornoMsec As String
+        Dim OraMin As String
         Dim ComparaDtPrimoRec As String
         Dim DtUltimoOra As String = ""
         Dim DtUltimoMin As String = ""
         Dim AMP As String = ""
-        Dim DtUltimoGiornoMsec As String = ""
+        Dim DtUltimoDataOra As String = ""
         Dim DtMinRec As String = ""
         Dim DtPrimoRec As String = ""
         Dim DtDaCaricare As String = ""
@@ -500,8 +500,8 @@ Module MStorici
                                 ' Scans only the local window. E.g. for QtMaxStor 5000 and
                                 ' QtaDatiStor 1000 it covers slots 5000 down to 4001.
                                 For K = QtMaxStor To Qt Step -1
-                                    DtUltimoGiornoMsec = CDate(StorLoc(Sot, Tf, K, 1)) & " " & StorLoc(Sot, Tf, K, 2)
-                                    If CDate(DtMinRec) = CDate(DtUltimoGiornoMsec) Then
+                                    DtUltimoDataOra = CDate(StorLoc(Sot, Tf, K, 1)) & " " & StorLoc(Sot, Tf, K, 2)
+                                    If CDate(DtMinRec) = CDate(DtUltimoDataOra) Then
                                         IndDtPrimoGiPar = K
                                         Exit For
                                     End If
@@ -559,7 +559,7 @@ Module MStorici
                 If ProgBarrLoginValue <= FLogin.ProgressBar1.Maximum Then FLogin.ProgressBar1.Value = ProgBarrLoginValue
                 Ritardo(200)
                 DtUltimoVal = ""
-                GiornoMsec = ""
+                OraMin = ""
                 ComparaDtPrimoRec = ""
                 For W = QtMaxStor To 1 Step -1
                     DrSql.Read()
@@ -567,15 +567,15 @@ Module MStorici
                         ComparaDtPrimoRec = Replace(Trim(DrSql("DataOra")), ".", ":") 'Controlla e sostituisce il punto con i : per evitare problemi
                         If ImpInternaz = "US" Then
                             DtUltimoVal = Trim(DrSql("DataOra")).Substring(0, 10) 'prende i primi 10 caratteri (dtUltimoValore = 10)  "02/11/2012"
-                            GiornoMsec = CStr(CDate(Hour(Trim(DrSql("DataOra"))) & ":" & Minute(Trim(DrSql("DataOra"))))) 'recupera ora e min
+                            OraMin = CStr(CDate(Hour(Trim(DrSql("DataOra"))) & ":" & Minute(Trim(DrSql("DataOra"))))) 'recupera ora e min
                         Else
                             DtUltimoVal = Trim(DrSql("DataOra")).Substring(0, 6) & Trim(DrSql("DataOra")).Substring(8, 2) 'prende i primi 6 caratteri e le ultime 2 cifre dell'anno
-                            GiornoMsec = Replace(Format(DrSql("DataOra"), "HH:mm"), ".", ":") 'ora e minuti (a mezzanotte il testo della data non ha l'ora)
+                            OraMin = Replace(Format(DrSql("DataOra"), "HH:mm"), ".", ":") 'ora e minuti (a mezzanotte il testo della data non ha l'ora)
                         End If
                     End If
 
                     If IsDBNull(DrSql("DataOra")) = False Then StorSql(Sot, Tf, W, 1) = DtUltimoVal
-                    If IsDBNull(DrSql("DataOra")) = False Then StorSql(Sot, Tf, W, 2) = GiornoMsec
+                    If IsDBNull(DrSql("DataOra")) = False Then StorSql(Sot, Tf, W, 2) = OraMin
                     If ImpInternaz = "US" Then
                         If IsDBNull(DrSql("Chiusura")) = False Then StorSql(Sot, Tf, W, 3) = Replace(Trim(DrSql("Chiusura")), ",", ".")
                     Else
@@ -679,7 +679,7 @@ Module MStorici
         Dim MinSec As String = ""
         Dim AMP As String = ""
         Dim StrArch As String
-        Dim M, N As String
+        Dim DataRiga, OraRiga As String
         Dim Ch As String
         Dim Vl As String
         Dim Str() As Object
@@ -720,19 +720,19 @@ Module MStorici
                                 If Len(Ora) = 1 Then Ora = "0" & Ora
                                 If Len(MinSec) = 1 Then MinSec = "0" & MinSec
 
-                                M = Gg & "/" & Mt & "/" & Right(Ar, 2)
-                                N = Ora & ":" & MinSec
+                                DataRiga = Gg & "/" & Mt & "/" & Right(Ar, 2)
+                                OraRiga = Ora & ":" & MinSec
                             Else
-                                M = Trim(Stor(Sot, Tf, Index, 1))
-                                N = Trim(Stor(Sot, Tf, Index, 2))
+                                DataRiga = Trim(Stor(Sot, Tf, Index, 1))
+                                OraRiga = Trim(Stor(Sot, Tf, Index, 2))
                             End If
                         Else
-                            M = Trim(Stor(Sot, Tf, Index, 1))
-                            N = Trim(Stor(Sot, Tf, Index, 2))
+                            DataRiga = Trim(Stor(Sot, Tf, Index, 1))
+                            OraRiga = Trim(Stor(Sot, Tf, Index, 2))
                         End If
                         Ch = Trim(Replace(Stor(Sot, Tf, Index, 3), ",", "."))
                         Vl = Trim(Stor(Sot, Tf, Index, 4))
-                        File.WriteLine(Index & ";" & M & ";" & N & ";" & Ch & ";" & Vl)
+                        File.WriteLine(Index & ";" & DataRiga & ";" & OraRiga & ";" & Ch & ";" & Vl)
                     Next
                     File.Close()
                 Catch ex As Exception
